@@ -995,7 +995,7 @@ Public Class clsUserOutput
                 Dim J As Integer
                 For J = 1 To CostTitles.NumberofDetailValues
                     Dim Summary As Integer
-                    Summary = CostTitles.Summary(J)
+                    Summary = CostTitles.LineIndex(J)
                     If Summary > 0 Then
                         OutputAccounts.Add(CostTitles.ReportText(J))
                     End If

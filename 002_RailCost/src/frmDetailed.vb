@@ -28,6 +28,24 @@ Public Class frmDetailed
     Dim ColMoveOffset As System.Drawing.Point
     Dim SegmentCosts As ArrayList
     Dim NumSegments As Integer
+
+    Public Sub New(ByVal UserChoices As clsMoveDef)
+        dUserChoices = UserChoices
+        InitializeComponent()
+        fntC_Label = New Font("Microsoft Sans Serif", 8.25!, FontStyle.Bold)
+        fntL_Label = New Font("Microsoft Sans Serif", 8.25!)
+        fntT_TextBox = fntL_Label
+        fntTb_Tab = fntL_Label
+        szC_Label = New Size(100, 20)
+        szL_Label = New Size(230, 20)
+        szT_TextBox = New Size(100, 20)
+        lblColOriginPoint = New Point(240, 8)
+        lblTitleOriginPoint = New Point(5, 34)
+        txtOriginPoint = New Point(240, 34)
+        ColMoveOffset = New Point(110, 0)
+        ColObjectOffset = New Point(0, 26)
+        Initialize()
+    End Sub
     ''' <summary>
     ''' The designer turns off the control box, so this button is the form's visible way to close.
     ''' Clicking it takes focus off the tab control, so the page being edited raises Validated and

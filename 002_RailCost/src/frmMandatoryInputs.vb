@@ -61,11 +61,11 @@ Public Class frmMandatoryInputs
                     ' Element 319 adds to the costs only when jurisdictional charges are on, which
                     ' InitializeProcessing reads from settings.
                     If Not UserChoices.JurisdictionalCharges Then Results(319) = 0.0
-                    ' The segment line shows element 274 scaled by that segment's PercentShipment,
+                    ' The segment line shows element 274 scaled by that segment's PercentSegmentMiles,
                     ' but the move total adds it once, from segment 1 only. Example: 274=200,
                     ' 0=1000, 319=50, percent 0.5 gives a line of 1150 and adds 1250 to the total
                     ' for segment 1.
-                    TotalShipmentCost = (Results(274) * UserChoices.PercentShipment(i) + Results(0) + Results(319))
+                    TotalShipmentCost = (Results(274) * UserChoices.PercentSegmentMiles(i) + Results(0) + Results(319))
                     AddCostsToRoute(i, TotalShipmentCost)
                     TotalCost += Results(0) + Results(319)
                     If i = 1 Then TotalCost += Results(274)

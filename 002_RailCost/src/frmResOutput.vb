@@ -263,7 +263,7 @@ Public Class frmResOutput
             ListItem.SubItems.Add(" 696")
             .Items.Add(ListItem)
             For j = 1 To i
-                If clsTable.DetailValue(j) > 0 Then
+                If clsTable.LineIndex(j) > 0 Then
                     ListItem = New ListViewItem(clsTable.ReportText(j))
                     ListItem.SubItems.Add(clsTable.OutputLineNum(j))
                     .Items.Add(ListItem)

@@ -1,0 +1,26 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Lets a test go through code that shows forms modally: each modal form is noted and closed
+''' once it is up, so no test waits on a dialog.
+''' </summary>
+Module Modal
+    Function FormsShownBy(ByVal Action As Action) As List(Of String)
+        Dim Shown As New List(Of String)
+        Dim Ticker As New Timer With {.Interval = 300}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim Top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                    If Top IsNot Nothing Then
+                                        Shown.Add(Top.GetType().Name)
+                                        Top.Close()
+                                    End If
+                                End Sub
+        Ticker.Start()
+        Try
+            Action()
+        Finally
+            Ticker.Stop()
+        End Try
+        Return Shown
+    End Function
+End Module
