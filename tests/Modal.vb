@@ -24,3 +24,14 @@ Module Modal
         Return Shown
     End Function
 End Module
+
+''' <summary>
+''' Leaves a control as a user does by tabbing on: its Validating and Validated events run.
+''' </summary>
+Module Entry
+    Sub Leave(ByVal Box As Control)
+        Dim Raise = Sub(Name As String, Args As Object) GetType(Control).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Box, {Args})
+        Raise("OnValidating", New ComponentModel.CancelEventArgs())
+        Raise("OnValidated", EventArgs.Empty)
+    End Sub
+End Module

@@ -20,8 +20,13 @@ Module TestData
         Return FileName
     End Function
 
-    ''' <summary>Fresh MoveCost settings whose saved unit cost file is a new one.</summary>
+    ''' <summary>
+    ''' Fresh MoveCost settings whose saved unit cost file is a new one. The forms read Worktable.CON
+    ''' from the folder of the running program, here the test host's, so it is placed there too.
+    ''' </summary>
     Function UseNewUnitCostFile() As FileCon.clsAppSettings
+        Dim Worktable As String = Path.Combine(Application.StartupPath, "Worktable.CON")
+        If Not File.Exists(Worktable) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Worktable.CON"), Worktable)
         Dim Settings As New FileCon.clsAppSettings("MoveCost")
         If File.Exists(Settings.XMLFileName) Then File.Delete(Settings.XMLFileName)
         Settings = New FileCon.clsAppSettings("MoveCost")

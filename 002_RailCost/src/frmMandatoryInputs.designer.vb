@@ -448,7 +448,7 @@ Partial Class frmMandatoryInputs
         '
         Me.mnuOutputDef.Index = 1
         Me.mnuOutputDef.Text = "Output Defaults"
-        Me.mnuOutputDef.Visible = False
+        Me.mnuOutputDef.Visible = True
         '
         'MenuItem3
         '

@@ -294,6 +294,13 @@ Public Class frmMandatoryInputs
         Me.Enabled = True
     End Sub
 
+    Private Sub mnuOutputDef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOutputDef.Click
+        Me.Enabled = False
+        Dim OutputOptions As New frmResOutput
+        OutputOptions.ShowDialog()
+        Me.Enabled = True
+    End Sub
+
     Private Sub AddCostsToRoute(ByVal Index As Integer, ByVal Tcost As Double)
         'Adds the costs to the route for display
 

@@ -306,9 +306,10 @@ Public Class frmResults
 		AddHandler myTextDocument.PrintPage, AddressOf myTextDocument._PrintPage
 		Try
 			Dim toolButton0 As New System.Windows.Forms.ToolStripButton
-			' Relies on the preview dialog's control layout. Controls(1) is cast to its ToolStrip
-			' and item 0 of that strip is hidden. A cast failure is caught below and reported as a
-			' printer problem.
+			' Relies on the preview dialog's control layout: where Controls(1) is its ToolStrip,
+			' item 0 of that strip is hidden and a "Select Printer" button is added. A dialog laid
+			' out otherwise is shown as it is.
+			If TypeOf Me.prtPreviewDialog.Controls(1) Is System.Windows.Forms.ToolStrip Then
 			toolButton0 = CType(Me.prtPreviewDialog.Controls(1), System.Windows.Forms.ToolStrip).Items(0)
 			toolButton0.Visible = False
 			
@@ -328,6 +329,7 @@ Public Class frmResults
 				toolButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
 				AddHandler toolButton.Click, AddressOf Me.btnNewPrint
 				CType(Me.prtPreviewDialog.Controls(1), System.Windows.Forms.ToolStrip).Items.Add(toolButton)
+			End If
 			End If
 			
 			Me.prtPreviewDialog.Document = myTextDocument

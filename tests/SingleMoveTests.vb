@@ -1,0 +1,172 @@
+Public Class SingleMoveTests
+    Private Function OpenMove() As RailCost.frmMandatoryInputs
+        Dim Move As New RailCost.frmMandatoryInputs
+        Move.Show()
+        Return Move
+    End Function
+
+    ''' <summary>Enters a segment as a user does: railroad, move type, miles, then on.</summary>
+    Private Sub AddSegment(ByVal Move As RailCost.frmMandatoryInputs, ByVal Railroad As String, ByVal MoveType As Integer, ByVal Miles As String)
+        Move.cboRailRoad.SelectedItem = Railroad
+        Move.cboShipType.SelectedIndex = MoveType
+        Move.txtMiles.Text = Miles
+        Leave(Move.txtMiles)
+        Leave(Move.cboShipType)
+    End Sub
+
+    Private Sub EnterShipment(ByVal Move As RailCost.frmMandatoryInputs, ByVal Cars As String, ByVal Tons As String, ByVal Rate As String)
+        Move.txtftNumber.Text = Cars
+        Leave(Move.txtftNumber)
+        Leave(Move.cboftType)
+        Leave(Move.grpFreightCar)
+        Move.txtshpTons.Text = Tons
+        Leave(Move.txtshpTons)
+        Leave(Move.cboshpComm)
+        Move.txtshpRate.Text = Rate
+        Leave(Move.txtshpRate)
+        Leave(Move.grpShipment)
+    End Sub
+
+    ''' <summary>A priced move of 300 miles on AAA then 500 on BBB, 10 cars of 80 tons.</summary>
+    Private Function CostedMove() As RailCost.frmMandatoryInputs
+        Dim Move As RailCost.frmMandatoryInputs = OpenMove()
+        AddSegment(Move, "AAA", 1, "300")
+        AddSegment(Move, "BBB", 0, "500")
+        EnterShipment(Move, "10", "80", "20000")
+        Move.btnCosts.PerformClick()
+        Return Move
+    End Function
+
+    Private Function Units(ByVal Move As RailCost.frmMandatoryInputs) As AlleDex.UnitFactors
+        Return GetType(RailCost.frmMandatoryInputs).GetField("EtableData", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Move)
+    End Function
+
+    <Fact>
+    Public Sub TwoSegmentMoveIsCosted()
+        UseNewUnitCostFile()
+        Dim Move As RailCost.frmMandatoryInputs = OpenMove()
+        Assert.Equal({"AAA", "BBB"}, Move.cboRailRoad.Items.Cast(Of String)())
+        Move.Close()
+        Move = CostedMove()
+        Dim Lines() As String = Move.txtMoveSegment.Lines
+        Assert.Equal(3, Lines.Length)
+        Assert.Contains("Net Variable Cost:", Lines(0))
+        Assert.Contains("Net Variable Cost:", Lines(1))
+        Assert.StartsWith("Total Move Variable Cost:", Lines(2))
+        Assert.Contains("Shipment R/VC Ratio", Lines(2))
+        Move.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WrongEntriesAreFlagged()
+        UseNewUnitCostFile()
+        Dim Move As RailCost.frmMandatoryInputs = OpenMove()
+        Move.cboRailRoad.SelectedItem = "AAA"
+        Move.txtMiles.Text = ""
+        Leave(Move.txtMiles)
+        Leave(Move.cboShipType)
+        Assert.NotEqual("", Move.ErrProd.GetError(Move.txtMiles))
+        AddSegment(Move, "AAA", 0, "300")
+        Move.rdoshpUnit.Checked = True
+        EnterShipment(Move, "10", "80", "")
+        Move.btnCosts.PerformClick()
+        Assert.Contains("greater than 49", Move.ErrProd.GetError(Move.txtftNumber))
+        Assert.DoesNotContain("Total", Move.txtMoveSegment.Text)
+        Move.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ChangedDetailedParameterChangesTheCost()
+        UseNewUnitCostFile()
+        Dim Move As RailCost.frmMandatoryInputs = CostedMove()
+        Dim Before As String = Move.txtMoveSegment.Lines(0)
+        Dim Detailed As New RailCost.frmDetailed(Move.UserChoices)
+        Detailed.Show()
+        Assert.Equal(2, Detailed.tpGeneral.Controls.OfType(Of Label)().Count(Function(l) l.Name.StartsWith("Lbl")))
+        Dim Circuity As Control = Detailed.tpGeneral.Controls("txtCR1")
+        Circuity.Text = (CDbl(Circuity.Text) * 2).ToString()
+        Leave(Detailed.tpGeneral)
+        Detailed.Close()
+        Move.btnCosts.PerformClick()
+        Assert.NotEqual(Before, Move.txtMoveSegment.Lines(0))
+        Move.Close()
+    End Sub
+
+    ''' <summary>The results form of a costed move, its report data made as Process Results makes it.</summary>
+    Private Function ProcessedResults(ByRef Move As RailCost.frmMandatoryInputs) As RailCost.frmResults
+        UseNewUnitCostFile()
+        Move = CostedMove()
+        Dim Results As New RailCost.frmResults(Move, Move.UserChoices, Units(Move))
+        Assert.True(Results.ProcessForm())
+        Return Results
+    End Function
+
+    <Fact>
+    Public Sub ReportIsBuiltFromTheWorktable()
+        Dim Move As RailCost.frmMandatoryInputs = Nothing
+        Dim Results As RailCost.frmResults = ProcessedResults(Move)
+        Results.Show()
+        Dim Shown = FormsShownBy(Sub() Results.btnPreview.PerformClick())
+        Assert.Contains("PrintPreviewDialog", Shown)
+        Dim Report As String = String.Join(vbLf, CType(Results.prtPreviewDialog.Document, RailCost.TextDocument).Text)
+        Dim Table As New RailCost.clsPrtControl()
+        Assert.Contains(Table.ReportText(1), Report)
+        Assert.Contains(Table.OutputLineNum(1), Report)
+        Move.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CsvHoldsTheWorktableLines()
+        Dim Move As RailCost.frmMandatoryInputs = Nothing
+        Dim Results As RailCost.frmResults = ProcessedResults(Move)
+        Dim Field = Function(Name As String) GetType(RailCost.frmResults).GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Results)
+        Dim Csv As New RailCost.clsCSVOutput(Move.UserChoices, 321, Units(Move), Field("dFvals"), Field("NumSegments"), True)
+        Dim FileName As String = Path.Combine(Directory.GetCurrentDirectory(), "move.csv")
+        Using Writer As New StreamWriter(FileName)
+            Writer.WriteLine(Csv.GenerateHeader())
+            Csv.ProcessTrainMileage(Writer)
+            Csv.ProcessTotals(Writer)
+        End Using
+        Dim Lines() As String = File.ReadAllLines(FileName)
+        Assert.StartsWith("""LINE"",""DESCRIPTION"",""SOURCE"",""RR 1"",""RR 2"",""TOTALS""", Lines(0))
+        Assert.StartsWith(""" 101"",", Lines(2))
+        Assert.StartsWith(""" 111"",", Lines(12))
+        Assert.StartsWith("""696"",", Lines(13))
+        Move.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SavedDefaultsAreUsedByTheNextMove()
+        UseNewUnitCostFile()
+        Dim Move As RailCost.frmMandatoryInputs = OpenMove()
+        Dim Options As New RailCost.frmOptions(Move)
+        Options.Show()
+        Options.txtFtCars.Text = "5"
+        Leave(Options.txtFtCars)
+        Options.cboComm.SelectedIndex = 3
+        Options.btnAccept.PerformClick()
+
+        Dim Output As New RailCost.frmResOutput
+        Output.Show()
+        Output.ckDataFile.Checked = True
+        Output.rdoColumn.Checked = True
+        Output.lstMandatory.Items(2).Selected = True
+        Output.btnAdd.PerformClick()
+        Output.btnAccept.PerformClick()
+        Move.Close()
+
+        Output = New RailCost.frmResOutput
+        Assert.Equal(1, Output.lstOutput.Items.Count)
+        Assert.True(Output.rdoColumn.Checked)
+        Move = OpenMove()
+        AddSegment(Move, "AAA", 0, "300")
+        Assert.Equal(3, Move.cboshpComm.SelectedIndex)
+        Move.rdoshpUnit.Checked = True
+        EnterShipment(Move, "10", "80", "")
+        Move.btnCosts.PerformClick()
+        Assert.Contains("Total Move Variable Cost", Move.txtMoveSegment.Text)
+        Move.btnRestart.PerformClick()
+        Assert.Equal("", Move.txtMoveSegment.Text)
+        Move.Close()
+    End Sub
+End Class
