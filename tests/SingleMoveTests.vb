@@ -37,17 +37,20 @@ Public Class SingleMoveTests
         Return Move
     End Function
 
+    ''' <summary>A private field of a form, as the form hands it on to the forms it opens.</summary>
+    Private Function Hidden(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Owner)
+    End Function
+
     Private Function Units(ByVal Move As RailCost.frmMandatoryInputs) As AlleDex.UnitFactors
-        Return GetType(RailCost.frmMandatoryInputs).GetField("EtableData", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Move)
+        Return Hidden(Move, "EtableData")
     End Function
 
     <Fact>
     Public Sub TwoSegmentMoveIsCosted()
         UseNewUnitCostFile()
-        Dim Move As RailCost.frmMandatoryInputs = OpenMove()
+        Dim Move As RailCost.frmMandatoryInputs = CostedMove()
         Assert.Equal({"AAA", "BBB"}, Move.cboRailRoad.Items.Cast(Of String)())
-        Move.Close()
-        Move = CostedMove()
         Dim Lines() As String = Move.txtMoveSegment.Lines
         Assert.Equal(3, Lines.Length)
         Assert.Contains("Net Variable Cost:", Lines(0))
@@ -119,8 +122,7 @@ Public Class SingleMoveTests
     Public Sub CsvHoldsTheWorktableLines()
         Dim Move As RailCost.frmMandatoryInputs = Nothing
         Dim Results As RailCost.frmResults = ProcessedResults(Move)
-        Dim Field = Function(Name As String) GetType(RailCost.frmResults).GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Results)
-        Dim Csv As New RailCost.clsCSVOutput(Move.UserChoices, 321, Units(Move), Field("dFvals"), Field("NumSegments"), True)
+        Dim Csv As New RailCost.clsCSVOutput(Move.UserChoices, 321, Units(Move), Hidden(Results, "dFvals"), Hidden(Results, "NumSegments"), True)
         Dim FileName As String = Path.Combine(Directory.GetCurrentDirectory(), "move.csv")
         Using Writer As New StreamWriter(FileName)
             Writer.WriteLine(Csv.GenerateHeader())
