@@ -34,4 +34,9 @@ Module Entry
         Raise("OnValidating", New ComponentModel.CancelEventArgs())
         Raise("OnValidated", EventArgs.Empty)
     End Sub
+
+    ''' <summary>A private field of a form, as the form hands it on to the forms it opens.</summary>
+    Function Hidden(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Owner)
+    End Function
 End Module

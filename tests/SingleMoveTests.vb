@@ -37,11 +37,6 @@ Public Class SingleMoveTests
         Return Move
     End Function
 
-    ''' <summary>A private field of a form, as the form hands it on to the forms it opens.</summary>
-    Private Function Hidden(ByVal Owner As Object, ByVal Name As String) As Object
-        Return Owner.GetType().GetField(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Owner)
-    End Function
-
     Private Function Units(ByVal Move As RailCost.frmMandatoryInputs) As AlleDex.UnitFactors
         Return Hidden(Move, "EtableData")
     End Function

@@ -33,6 +33,7 @@ Public Class clsBatchMoves
     Private LowUnitTrainCars As Integer = 50
     Private MaxSegmentDistance As Integer = 4000
     Private MaxTonsperFtCar As Integer = 250
+    Private Delimiter As String = ","
 
     Sub New(ByVal RailData As AlleDex.UnitFactors)
         Dim Support As New clsSupport
@@ -106,13 +107,12 @@ Public Class clsBatchMoves
     ''' receives the result text.
     ''' </summary>
     Function ProcessMove(ByVal Record As String, ByRef File As StreamWriter, ByVal MaxWeight As Integer) As String
-        Dim HoldValue, Delimiter As String
+        Dim HoldValue As String
         Dim DecodeCommands() As String
         Dim Jurisdiction, TotTons As Integer
         Dim RC As Double
         Dim I, LocalI, Line, Icar As Integer
         Dim RR As String
-        Delimiter = ","
         DecodeCommands = DecodeRecord(Record, CChar(" "))
         Dim StartLoc As Integer = 0
         ' One blank slot is appended for each token on every call. The list is emptied only on
