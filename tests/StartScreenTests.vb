@@ -18,5 +18,13 @@ Public Class StartScreenTests
         Dim About As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) TypeOf f Is RailCost.frmAbout)
         Assert.Contains("Version", About.Controls.OfType(Of Label)().Single().Text)
         About.Close()
+
+        Batch.Show()
+        Assert.Contains("frmOpening", FormsShownBy(Sub() Batch.BtnQuit.PerformClick()))
+        Assert.True(Batch.IsDisposed)
+        Batch = New RailCost.frmBatchControl
+        Batch.Show()
+        Batch.mExit.PerformClick()
+        Assert.True(Batch.IsDisposed)
     End Sub
 End Class
