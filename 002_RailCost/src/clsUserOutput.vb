@@ -151,7 +151,7 @@ Public Class clsUserOutput
                             BuildCost(AccountIdx)
                         End If
                         ' Add the segment attributes.
-                        BuildOutput(fvals(AccountIdx), J)
+                        BuildOutput(fvals(CostIndex(AccountIdx)), J)
                     End If ' End Cost Account Segment
                     ' This is a Mandatory Account segment.
                     If strType = "M" Then
@@ -561,7 +561,7 @@ Public Class clsUserOutput
                         fvals = U.Calculate
 
                         ' Add the segment attributes.
-                        BuildOutput(fvals(PartNum), J)
+                        BuildOutput(fvals(CostIndex(PartNum)), J)
                     End If ' End Segment Type C
                     ' This is a Mandatory Account segment.
                     If strType = "M" Then
@@ -1072,6 +1072,18 @@ Public Class clsUserOutput
             End If
         End If
     End Sub
+
+    ' A "C" code is a row of the cost list in frmResOutput: row 0 is the total, and each later row
+    ' the next detail value whose value index is above zero. This returns that value index.
+    Private Function CostIndex(ByVal Row As Integer) As Integer
+        If Row = 0 Then Return 0
+        Dim J As Integer
+        For J = 1 To CostTitles.NumberofDetailValues
+            If CostTitles.LineIndex(J) > 0 Then Row -= 1
+            If Row = 0 Then Return CostTitles.LineIndex(J)
+        Next
+        Return -1
+    End Function
 
     ' Private function to Return the MoveCost object
     Private Function GetSegment(ByVal Index As Integer) As MoveCost

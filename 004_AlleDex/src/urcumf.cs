@@ -270,7 +270,7 @@ namespace AlleDex
 		/// Maps an account name to an eight-character key that starts with "1". Character 1 is the
 		/// report number. A "C" at index 6 or 7 sets how the group digits are copied. The code
 		/// after the "C" fills positions 6 and 7, or only position 7 if it is a single character.
-		/// For example, "A4L203C1" gives "14L20301".
+		/// For example, "A4L203C1" gives "14020301".
 		/// </summary>
 		private string ConvertWorkTableLoc(string WTLoc)
 		{
