@@ -108,8 +108,8 @@ Public Class LibraryTests
         Move.URCS.Add(Engine(Units, "AAA", 300))
         Move.DefSegment("BBB", 1, 600)
         Move.URCS.Add(Engine(Units, "BBB", 600))
-        Dim AAA() As Double = Engine(Units, "AAA", 300).Calculate()
-        Dim BBB() As Double = Engine(Units, "BBB", 600).Calculate()
+        Dim AAA() As Double = Move.URCS(0).Calculate()
+        Dim BBB() As Double = Move.URCS(1).Calculate()
         Dim AAACost As String = AAA(0).ToString(), BBBCost As String = BBB(0).ToString()
         Dim Output = Function(Attributes As String) New RailCost.clsUserOutput(Move, "MoveCost", New RailCost.clsPrtControl()).GetCostValues(Attributes)
         Dim NL As String = Environment.NewLine
