@@ -117,6 +117,9 @@ Public Class SingleMoveTests
     Public Sub CsvHoldsTheWorktableLines()
         Dim Move As RailCost.frmMandatoryInputs = Nothing
         Dim Results As RailCost.frmResults = ProcessedResults(Move)
+        Assert.Equal({"frmResults"}, FormsShownBy(Sub() Results.ShowDialog()))
+        Assert.True(Results.btnFile.Enabled)
+        Assert.NotNull(Hidden(Results, "Filesettings"))
         Dim Csv As New RailCost.clsCSVOutput(Move.UserChoices, 321, Units(Move), Hidden(Results, "dFvals"), Hidden(Results, "NumSegments"), True)
         Dim FileName As String = Path.Combine(Directory.GetCurrentDirectory(), "move.csv")
         Using Writer As New StreamWriter(FileName)

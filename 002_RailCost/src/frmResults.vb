@@ -39,11 +39,11 @@ Public Class frmResults
 	End Sub
 
 	''' <summary>
-	''' Settings are reread on every activation, so the output folder and export attributes always
-	''' reflect the last saved values. The default here is "", so a missing setting still enables
-	''' the export. Only the literal "None" disables it.
+	''' Settings are reread on load and on every activation, so the output folder and export
+	''' attributes always reflect the last saved values. The default here is "", so a missing
+	''' setting still enables the export. Only the literal "None" disables it.
 	''' </summary>
-	Private Sub frmResults_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+	Private Sub frmResults_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Load
 		Filesettings = New clsAppSettings(FileControlName)
 		LocalFileDirectory = Filesettings.GetSettingStr(FileControlName, "User Output File Directory", "")
 		ControlString = Filesettings.GetSettingStr(FileControlName, "User Defined Output Attributes", "")
@@ -181,6 +181,12 @@ Public Class frmResults
 		End Try
 	End Sub
 	
+	Private Sub PreviewToolBar_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+		If e.Button Is CType(sender, System.Windows.Forms.ToolBar).Buttons(0) Then
+			btnNewPrint(sender, e)
+		End If
+	End Sub
+	
 	Private Sub btnPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPreview.Click
 		ProcessPreview()
 	End Sub
@@ -307,8 +313,7 @@ Public Class frmResults
 		Try
 			Dim toolButton0 As New System.Windows.Forms.ToolStripButton
 			' Relies on the preview dialog's control layout: where Controls(1) is its ToolStrip,
-			' item 0 of that strip is hidden and a "Select Printer" button is added. A dialog laid
-			' out otherwise is shown as it is.
+			' item 0 of that strip is hidden and a "Select Printer" button is added.
 			If TypeOf Me.prtPreviewDialog.Controls(1) Is System.Windows.Forms.ToolStrip Then
 			toolButton0 = CType(Me.prtPreviewDialog.Controls(1), System.Windows.Forms.ToolStrip).Items(0)
 			toolButton0.Visible = False
@@ -330,6 +335,11 @@ Public Class frmResults
 				AddHandler toolButton.Click, AddressOf Me.btnNewPrint
 				CType(Me.prtPreviewDialog.Controls(1), System.Windows.Forms.ToolStrip).Items.Add(toolButton)
 			End If
+			ElseIf TypeOf Me.prtPreviewDialog.Controls(0) Is System.Windows.Forms.ToolBar Then
+				' Where Controls(0) is a ToolBar, its print button opens the print dialog. The handler
+				' is removed first, so the reused dialog gets it only once.
+				RemoveHandler CType(Me.prtPreviewDialog.Controls(0), System.Windows.Forms.ToolBar).ButtonClick, AddressOf Me.PreviewToolBar_ButtonClick
+				AddHandler CType(Me.prtPreviewDialog.Controls(0), System.Windows.Forms.ToolBar).ButtonClick, AddressOf Me.PreviewToolBar_ButtonClick
 			End If
 			
 			Me.prtPreviewDialog.Document = myTextDocument
