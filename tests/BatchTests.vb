@@ -56,6 +56,11 @@ Public Class BatchTests
         Dim Accepted As Boolean = True
         Assert.Equal(1, FormsShownBy(Sub() Accepted = ChooseControlFile(Batch, BadLine & ThreeMoves)).Count)
         Assert.False(Accepted)
+        ' Moves read before a bad line are not kept for the next file.
+        Assert.Equal(1, FormsShownBy(Sub() Accepted = ChooseControlFile(Batch, ThreeMoves & vbLf & BadLine)).Count)
+        Assert.False(Accepted)
+        Assert.True(ChooseControlFile(Batch, ThreeMoves))
+        Assert.Equal(4, Start(Batch).Length)
         Batch.Close()
     End Sub
 
@@ -65,11 +70,18 @@ Public Class BatchTests
         Dim Batch As RailCost.frmBatchControl = OpenBatch()
         Dim Options As New RailCost.frmBatchOptions(Batch)
         Options.Show()
+        ' A rejected entry, a cleared box too, keeps its saved value.
+        Options.txtFtCars.Text = "0"
+        Leave(Options.txtFtCars)
+        Options.txtMaxDist.Text = ""
+        Leave(Options.txtMaxDist)
         Options.txtErrcnt.Text = "1"
         Leave(Options.txtErrcnt)
         Options.txtTperC.Text = "50"
         Leave(Options.txtTperC)
         Options.btnAccept.PerformClick()
+        Dim Saved As New FileCon.clsAppSettings("MoveCost")
+        Assert.Equal({1, 4000}, {Saved.GetSettingInt("MoveCost", "Low Unit Train FtCars", 1), Saved.GetSettingInt("MoveCost", "Maximum Allowable Distance", 4000)})
         Assert.Equal({"frmBatchOptions"}, FormsShownBy(Sub() Batch.mnuDataDef.PerformClick()))
         Assert.True(ChooseControlFile(Batch, BadLine & ThreeMoves))
         Batch.Close()
@@ -92,5 +104,8 @@ Public Class BatchTests
         Assert.Contains("Blank lines", Moves.checkForObsoleteOrAllowedCommands("  "))
         Dim Output As New StreamWriter(New MemoryStream())
         Assert.StartsWith("""SegmentType is not defined", Moves.ProcessMove("NEW MOVE RR AAA SG XX DIS 300 FC 1 NC 10 OWN R COM 11 WT 80 SZ 1", Output, 200))
+        ' A variable named by letters gives an empty column.
+        Moves.ProcessMove("OUTPUT VARIABLES ABC", Output, 200)
+        Assert.Equal(",", Moves.ProcessMove("NEW MOVE RR AAA SG OT DIS 300 FC 1 NC 10 OWN R COM 11 WT 80 SZ 1", Output, 200))
     End Sub
 End Class

@@ -52,6 +52,11 @@ Public Class SingleMoveTests
         Assert.Contains("Net Variable Cost:", Lines(1))
         Assert.StartsWith("Total Move Variable Cost:", Lines(2))
         Assert.Contains("Shipment R/VC Ratio", Lines(2))
+        ' Costed again as a multiple car move, each segment keeps one cost engine.
+        Move.rdoshpMult.Checked = True
+        Leave(Move.grpShipment)
+        Move.btnCosts.PerformClick()
+        Assert.Equal(2, Move.UserChoices.URCS.Count)
         Move.Close()
     End Sub
 
@@ -113,6 +118,67 @@ Public Class SingleMoveTests
         Move.Close()
     End Sub
 
+    ''' <summary>Prints a document as a printer asks for its pages; gives the line offset after each page.</summary>
+    Private Function PrintedPages(ByVal Document As RailCost.TextDocument) As List(Of Integer)
+        Dim Offsets As New List(Of Integer)
+        Using Page As New System.Drawing.Bitmap(850, 1100), Canvas As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Page)
+            Document._BeginPrint(Document, New System.Drawing.Printing.PrintEventArgs())
+            Dim Args As System.Drawing.Printing.PrintPageEventArgs
+            Do
+                Args = New System.Drawing.Printing.PrintPageEventArgs(Canvas, New System.Drawing.Rectangle(100, 100, 650, 900), New System.Drawing.Rectangle(0, 0, 850, 1100), Nothing)
+                Document._PrintPage(Document, Args)
+                Offsets.Add(Document.Offset)
+            Loop While Args.HasMorePages
+        End Using
+        Return Offsets
+    End Function
+
+    <Fact>
+    Public Sub ReportPagesTakeEveryLine()
+        Dim ShortReport As New RailCost.PrintSetup
+        For Each Line As String In {"first", "second", "last"}
+            ShortReport.FMT(Line, 1)
+            ShortReport.NewLine()
+            If Line = "first" Then ShortReport.NewPage()
+        Next
+        Dim Document As New RailCost.TextDocument(ShortReport.OutputReport, 10)
+        ' The page break after the second line leaves the last line a page of its own.
+        Assert.Equal({2, 0}, PrintedPages(Document))
+        ' Page 1 alone, then all pages again from the first line.
+        Document.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.SomePages
+        Document.StartPage = 1
+        Document.EndPage = 1
+        Assert.Equal({2}, PrintedPages(Document))
+        Document.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages
+        Assert.Equal({2, 0}, PrintedPages(Document))
+
+        ' More lines than there are page-break flags.
+        Dim LongReport As New RailCost.PrintSetup
+        For i As Integer = 1 To 1100
+            LongReport.FMT(i.ToString(), 1)
+            LongReport.NewLine()
+        Next
+        Dim Offsets As List(Of Integer) = PrintedPages(New RailCost.TextDocument(LongReport.OutputReport, 10))
+        Assert.Equal(0, Offsets.Last())
+        Assert.Equal(CInt(Math.Ceiling(1100 / Offsets(0))), Offsets.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SummaryAndTotalsAgreeWhenTheSavedAddOnChoiceDiffers()
+        Dim Settings As FileCon.clsAppSettings = UseNewUnitCostFile()
+        Dim Move As RailCost.frmMandatoryInputs = CostedMove()
+        ' The move was costed with the add-on; the saved default is switched off only afterwards.
+        Settings.SaveSettingInt("MoveCost", "Jurisdictional Calculation", 0)
+        Dim Results As New RailCost.frmResults(Move, Move.UserChoices, Units(Move))
+        Assert.True(Results.ProcessForm())
+        Results.Show()
+        FormsShownBy(Sub() Results.btnPreview.PerformClick())
+        Dim Report() As String = CType(Results.prtPreviewDialog.Document, RailCost.TextDocument).Text
+        Dim LastAmount = Function(Line As String) CDbl(New String(Line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Last().Where(Function(c) Char.IsDigit(c) Or c = "."c).ToArray()))
+        Assert.Equal(LastAmount(Report.First(Function(l) l.Contains("Total Costs for Move"))), LastAmount(Report.First(Function(l) l.Contains("700  TOTAL VARIABLE SHIPMENT COST"))), 1)
+        Move.Close()
+    End Sub
+
     <Fact>
     Public Sub CsvHoldsTheWorktableLines()
         Dim Move As RailCost.frmMandatoryInputs = Nothing
@@ -145,18 +211,33 @@ Public Class SingleMoveTests
         Leave(Options.txtFtCars)
         Options.cboComm.SelectedIndex = 3
         Options.btnAccept.PerformClick()
+        ' An edit left by Cancel changes nothing.
+        Options = New RailCost.frmOptions(Move)
+        Options.Show()
+        Options.txtFtCars.Focus()
+        Options.txtFtCars.Text = "7"
+        Options.btnCancel.Focus()
+        Options.btnCancel.PerformClick()
+        Assert.Equal(5, Move.UserChoices.UnitTrainFreightCarRangeLow)
 
         Dim Output As New RailCost.frmResOutput
         Output.Show()
         Output.ckDataFile.Checked = True
         Output.rdoColumn.Checked = True
-        Output.lstMandatory.Items(2).Selected = True
-        Output.btnAdd.PerformClick()
+        ' Row 2 is added twice with row 4 between; removing the later copy keeps the other two.
+        For Each Row As Integer In {2, 4, 2}
+            Output.lstMandatory.SelectedItems.Clear()
+            Output.lstMandatory.Items(Row).Selected = True
+            Output.btnAdd.PerformClick()
+        Next
+        Output.lstOutput.SelectedItems.Clear()
+        Output.lstOutput.Items(2).Selected = True
+        Output.btnRemove.PerformClick()
         Output.btnAccept.PerformClick()
         Move.Close()
 
         Output = New RailCost.frmResOutput
-        Assert.Equal(1, Output.lstOutput.Items.Count)
+        Assert.Equal({Output.lstMandatory.Items(2).Text, Output.lstMandatory.Items(4).Text}, Output.lstOutput.Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
         Assert.True(Output.rdoColumn.Checked)
         Move = OpenMove()
         AddSegment(Move, "AAA", 0, "300")
@@ -167,6 +248,12 @@ Public Class SingleMoveTests
         Assert.Contains("Total Move Variable Cost", Move.txtMoveSegment.Text)
         Move.btnRestart.PerformClick()
         Assert.Equal("", Move.txtMoveSegment.Text)
+        ' A route begun as an intraterminal move and dropped leaves the next route its own choices.
+        AddSegment(Move, "AAA", 2, "10")
+        EnterShipment(Move, "10", "80", "")
+        Move.btnRestart.PerformClick()
+        AddSegment(Move, "AAA", 1, "300")
+        Assert.Equal({"Receive & Terminate", "Receive & Deliver"}, Move.cboShipType.Items.Cast(Of String)())
         Move.Close()
     End Sub
 End Class

@@ -320,10 +320,15 @@ Public Class clsBatchMoves
                     ' Calculate. They are set on CostProcess, which is kept across MOVE lines
                     ' until a NEW line or a change of railroad, so an override stays in force for
                     ' later moves on the same engine.
-                    For I = 9 To Jurisdiction Step 2
-                        SetDetailedPrameter(ProcessCommands(I), ProcessCommands(I + 1))
-                        LocalI += 2
-                    Next
+                    Try
+                        For I = 9 To Jurisdiction Step 2
+                            SetDetailedPrameter(ProcessCommands(I), ProcessCommands(I + 1))
+                            LocalI += 2
+                        Next
+                    Catch
+                        HoldValue = """" + "Override is not defined correctly on record: " + Record + """"
+                        GoTo EndIt
+                    End Try
                 End If
                 Icar = CostProcess.ShipmentType
                 RR = CostProcess.CarrierID
@@ -732,9 +737,8 @@ EndIt:
         ' V501 to V537 give 238 to 274. V540 to V566 give 275 to 301, and V570 to V587 give 302 to
         ' 319. Codes in the gaps, such as V249 or V538, return an empty column.
         If Pram.Length = 4 Then
-            ' CInt throws on a non-numeric code. GetVariable has no handler and neither does the
-            ' call site, so the exception passes out of ProcessMove.
-            HoldValue = CInt(Pram.Substring(1, Pram.Length - 1))
+            ' A code that is not a number gives an empty column, as a code in the gaps does.
+            If Not Integer.TryParse(Pram.Substring(1, Pram.Length - 1), HoldValue) Then Return ""
             If HoldValue > 100 And HoldValue <= 111 Then Return FVals(HoldValue - 100).ToString
             If HoldValue > 200 And HoldValue <= 248 Then Return FVals(HoldValue - 189).ToString
             If HoldValue > 249 And HoldValue <= 290 Then Return FVals(HoldValue - 190).ToString
@@ -1086,7 +1090,7 @@ EndIt:
 
     ''' <summary>
     ''' Applies one numbered override. Codes outside 1 to 64, and code 34, change nothing. A code or
-    ''' value that does not parse is dropped without a message, and the move is costed without it.
+    ''' value that does not parse is passed on to ProcessMove, which reports the line.
     ''' </summary>
     Private Sub SetDetailedPrameter(ByVal sCommand As String, ByVal CostParm As String)
         Dim Command As Integer
@@ -1176,7 +1180,7 @@ EndIt:
 
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

@@ -86,6 +86,9 @@ Public Class TextDocument
 
         'Cast the sender object back to TextDocument type
         Dim srcDocument As TextDocument = CType(sender, TextDocument)
+        ' Every run starts from the first line and page, whatever an earlier run left.
+        srcDocument.Offset = 0
+        _PageNumber = 0
 
         ' For a page range, the run starts by moving Offset past the earlier pages, counting page
         ' breaks until _PageNumber reaches _StartPage.
@@ -98,7 +101,7 @@ Public Class TextDocument
                     'Get to correct page
                     Do
                         srcDocument.Offset += 1
-                    Loop Until _PageControl(srcDocument.Offset - 1) = True Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
+                    Loop Until (srcDocument.Offset - 1 <= _PageControl.GetUpperBound(0) AndAlso _PageControl(srcDocument.Offset - 1) = True) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
                     _PageNumber += 1  'increment page count by 1, you hit a page break (or end)
                 Loop
 
@@ -131,9 +134,10 @@ Public Class TextDocument
 
         ' Shown 1-based, centred at the top of the page bounds rather than inside the margins.
         e.Graphics.DrawString((1 + _PageNumber).ToString, fhead, Brushes.Black, pnt)
+        fhead.Dispose()
 
         ' At least one line is taken per page. The loop ends when the next line would not fit, at
-        ' a page-break flag or at the end of Text.
+        ' a page-break flag or at the end of Text. Lines past the flags' end have no flag.
         Do
             'determien how many pages to print based on the page counter
             If Not srcDocument.PrinterSettings.PrintRange = Printing.PrintRange.AllPages Then
@@ -149,11 +153,11 @@ Public Class TextDocument
             End If
             'Add one line to the DependentPrintPosition
             srcDocument.Offset += 1
-        Loop Until topMargin + lineHeight > e.MarginBounds.Bottom Or _PageControl(srcDocument.Offset - 1) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
+        Loop Until topMargin + lineHeight > e.MarginBounds.Bottom Or (srcDocument.Offset - 1 <= _PageControl.GetUpperBound(0) AndAlso _PageControl(srcDocument.Offset - 1)) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
 
 
         'if the TextDocument.Printposition is < Lines to be printed then print another page
-        If srcDocument.Offset < srcDocument.Text.GetUpperBound(0) Then
+        If srcDocument.Offset <= srcDocument.Text.GetUpperBound(0) Then
             ' HasMorePages stays False unless set here, which ends the job.
             If srcDocument.PrinterSettings.PrintRange = Printing.PrintRange.AllPages Then
                 e.HasMorePages = True 'send to printer

@@ -603,7 +603,7 @@ Public Class clsCSVOutput
         result9.Append(QUOTE & "704" & QUOTE & DELIMITER & QUOTE & "Revenue to Variable Cost Ratio" & QUOTE & DELIMITER & QUOTE & "REV/L700" & QUOTE & DELIMITER)
 
         For Segment = 1 To NumSegments
-            moveDefinition = GetSegment(Segment)
+            moveDefinition = GetSegment(Segment - 1)
             Dim hold As Double() = GetCost(Segment)
             tmpD1(Segment) = hold(0)
             If AddJurisdictional = True Then

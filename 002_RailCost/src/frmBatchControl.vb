@@ -41,6 +41,11 @@ Public Class frmBatchControl
 	Private Sub mOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mOpen.Click
 		Dim logicbool As Boolean
 		logicbool = UserDialogFile()
+		' Moves are costed from the unit factors the batch processor was built with.
+		If logicbool Then
+			BatchProcess = New clsBatchMoves(EtableData)
+			BatchProcess.UpdateDefaultValues(FileControlName)
+		End If
 	End Sub 'mOpen_Click
 
 	Private Sub mExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mExit.Click
@@ -213,6 +218,9 @@ Public Class frmBatchControl
 		Dim ObsoleteString As String
 		Dim ErrorProcessMsg As String
 
+		' Each file is checked and stored on its own, so nothing is kept from an earlier file.
+		ProcessRec.Clear()
+		ErrorCount = 0
 		Try
 
 			SRead = New StreamReader(BatchFileName)
@@ -221,6 +229,7 @@ Public Class frmBatchControl
 		Catch
 
 			ErrorProcessMsg = "Cannot open: " & BatchFileName
+			MessageBox.Show(ErrorProcessMsg, "Error Processing Input File", MessageBoxButtons.OK, MessageBoxIcon.Information)
 			Return False
 
 		End Try
@@ -244,8 +253,7 @@ Public Class frmBatchControl
 				' returns the exact string "True". Any other text counts as an error and is shown
 				' in the message.
 				If ObsoleteString <> "True" Then
-					' ErrorCount is a form field, so the count carries over between calls on this
-					' form.
+					' ErrorCount counts the bad lines of this file.
 					ErrorCount = ErrorCount + 1
 					' With the default limit of 0, the first bad line stops the load. With a limit
 					' of 2, the third bad line stops it.
@@ -281,6 +289,7 @@ Public Class frmBatchControl
 			If TimeDialogDisplayed = UserDialogFile() Then
 				If Not TimeDialogDisplayed Then
 					Me.Close()
+					Exit Sub
 				End If
 			End If
 		End If
@@ -351,6 +360,8 @@ Public Class frmBatchControl
 
 		Catch ex As Exception
 
+			Me.Cursor = Cursors.Default
+			MessageBox.Show(ex.Message, "Unit Cost File Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
 			Return False
 
 		End Try
@@ -466,6 +477,13 @@ Public Class frmBatchControl
 
 	End Function
 #End Region
+
+	''' <summary>
+	''' An output file chosen but not written to is closed with the form.
+	''' </summary>
+	Private Sub frmBatchControl_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+		If SWr IsNot Nothing Then SWr.Close()
+	End Sub
 
 	Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
 

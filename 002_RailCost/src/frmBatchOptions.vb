@@ -69,20 +69,29 @@ Public Class frmBatchOptions
             Intc = 1
         End If
 
-        ' Changes is set only when one of the four text boxes passes validation. All five settings
-        ' are then written together, including the check box state.
+        ' Changes is set only when one of the four text boxes passes validation. The settings are
+        ' then written together, including the check box state; a box showing an error keeps its
+        ' saved value.
         If Changes Then
 
-            Intr = CInt(txtFtCars.Text)
-            Filesettings.SaveSettingInt(FileControlName, "Low Unit Train FtCars", Intr)
-            Intr = CInt(txtMaxDist.Text)
-            Filesettings.SaveSettingInt(FileControlName, "Maximum Allowable Distance", Intr)
-            Intr = CInt(txtTperC.Text)
-            Filesettings.SaveSettingInt(FileControlName, "Maximum Tons Per Car", Intr)
+            If Errprod.GetError(txtFtCars) = "" Then
+                Intr = CInt(txtFtCars.Text)
+                Filesettings.SaveSettingInt(FileControlName, "Low Unit Train FtCars", Intr)
+            End If
+            If Errprod.GetError(txtMaxDist) = "" Then
+                Intr = CInt(txtMaxDist.Text)
+                Filesettings.SaveSettingInt(FileControlName, "Maximum Allowable Distance", Intr)
+            End If
+            If Errprod.GetError(txtTperC) = "" Then
+                Intr = CInt(txtTperC.Text)
+                Filesettings.SaveSettingInt(FileControlName, "Maximum Tons Per Car", Intr)
+            End If
             'save the Jurisdictional Calculation
             Filesettings.SaveSettingInt(FileControlName, "Jurisdictional Calculation", Intc)
-            Intr = CInt(txtErrcnt.Text)
-            Filesettings.SaveSettingInt(FileControlName, "Batch Process Control File Errors Allowed", Intr)
+            If Errprod.GetError(txtErrcnt) = "" Then
+                Intr = CInt(txtErrcnt.Text)
+                Filesettings.SaveSettingInt(FileControlName, "Batch Process Control File Errors Allowed", Intr)
+            End If
         End If
 
         'Make the option form disappear and give control back to the main form
@@ -103,7 +112,12 @@ Public Class frmBatchOptions
     Private Sub txtFtCars_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFtCars.Validated
         Dim IntFtCars As Integer
 
-        IntFtCars = CInt(txtFtCars.Text)
+        ' Text that is not a number fails the check below.
+        Try
+            IntFtCars = CInt(txtFtCars.Text)
+        Catch
+            IntFtCars = 0
+        End Try
         If IntFtCars > 0 Then
             ' An empty message clears the error icon left by an earlier bad entry.
             Errprod.SetError(DirectCast(sender, Control), "")
@@ -117,7 +131,11 @@ Public Class frmBatchOptions
     Private Sub txtMaxDist_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMaxDist.Validated
         Dim IntMaxDist As Integer
 
-        IntMaxDist = CInt(txtMaxDist.Text)
+        Try
+            IntMaxDist = CInt(txtMaxDist.Text)
+        Catch
+            IntMaxDist = 0
+        End Try
         If IntMaxDist > 0 Then
             Errprod.SetError(DirectCast(sender, Control), "")
             Changes = True
@@ -130,7 +148,11 @@ Public Class frmBatchOptions
     Private Sub txtTperC_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTperC.Validated
         Dim IntTperC As Integer
 
-        IntTperC = CInt(txtTperC.Text)
+        Try
+            IntTperC = CInt(txtTperC.Text)
+        Catch
+            IntTperC = 0
+        End Try
         If IntTperC > 0 Then
             Errprod.SetError(DirectCast(sender, Control), "")
             Changes = True
@@ -143,7 +165,11 @@ Public Class frmBatchOptions
     Private Sub txtErrcnt_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtErrcnt.Validated
         Dim Intcnt As Integer
 
-        Intcnt = CInt(txtErrcnt.Text)
+        Try
+            Intcnt = CInt(txtErrcnt.Text)
+        Catch
+            Intcnt = -1
+        End Try
         ' Zero is accepted here, unlike the other three fields.
         If Intcnt >= 0 Then
             Errprod.SetError(DirectCast(sender, Control), "")

@@ -384,10 +384,11 @@ Public Class frmMandatoryInputs
             SegmentIndex = SegIndex - 1
             ' UserChoices.URCS caches one MoveCost per segment, in segment order. A new one is
             ' built when this segment has no entry yet (Count equals its zero-based index) or when
-            ' the shipment size differs from the one last calculated.
+            ' the shipment size differs from the one last calculated; then it replaces the entry.
             If ShipTypeChanged Or UserChoices.URCS.Count = SegmentIndex Then
                 ResultDef = New CaldaVia.MoveCost(CType(EtableData, AlleDex.UnitFactors))
-                NewSeg = True
+                NewSeg = (UserChoices.URCS.Count = SegmentIndex)
+                If Not NewSeg Then UserChoices.URCS(SegmentIndex) = ResultDef
                 CurrentShipmentType = UserChoices.MoveIdx
             Else
                 ' A change of car ownership or to Single size replaces the cached object for this
@@ -472,6 +473,7 @@ Public Class frmMandatoryInputs
     Private Sub InitializeProcessing()
         UserChoices = New clsMoveDef
         SegmentCount = 0
+        BasicMoveType = 0
         OutputResults(0) = ""
         OutputResults(1) = ""
         OutputResults(2) = ""
@@ -555,7 +557,9 @@ Public Class frmMandatoryInputs
             Me.Cursor = Cursors.Default
             Me.Text = "Define Rail Movement   -    Using Input File: " & _
                        FileSettings.GetSettingStr(FileControlName, "Input File", "")
-        Catch
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, "Unit Cost File Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End Try
         Return True

@@ -60,6 +60,7 @@ Partial Public Class frmOptions
         '
         'btnCancel
         '
+        Me.btnCancel.CausesValidation = False
         Me.btnCancel.Location = New System.Drawing.Point(216, 296)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(80, 24)

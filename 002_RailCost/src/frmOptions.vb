@@ -22,6 +22,9 @@ Partial Public Class frmOptions
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        ' The boxes are shown again as they opened, so an edit that closing validates changes
+        ' nothing.
+        Initialize()
         ExitOptions()
     End Sub
 

@@ -152,7 +152,7 @@ Public Class frmResOutput
                 ' ControlLoc has not changed yet, so u still points at the code of the row just
                 ' removed.
                 OutputStr = OutputValue(u)
-                ControlLoc.Remove(OutputStr)
+                ControlLoc.RemoveAt(u)
             Next
         End If
     End Sub

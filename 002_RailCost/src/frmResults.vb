@@ -664,7 +664,8 @@ Public Class frmResults
 			Segment = GetSegment(LineCount)
 			FVars = GetCost(LineCount)
 			Total(LineCount) = FVars(0)
-			If AddJurisdictional = True Then
+			' As on the summary page, FVars(319) is already 0 when JurisdictionalCharges is off.
+			If pUserChoice.JurisdictionalCharges = True Then
 				Total(LineCount) = FVars(0) + FVars(319)
 			End If
 			Total(0) = Total(0) + Total(LineCount)
@@ -1093,16 +1094,16 @@ Public Class frmResults
 		
 		temp = orig
 		pos = temp.IndexOf("(#1)")
-		If pos > 0 Then
+		If pos >= 0 Then
 			idx = 100 + pUserChoice.FtCar
 			answ = idx.ToString
 			temp = temp.Replace("(#1)", answ)
 		End If
 		
 		pos = temp.IndexOf("(#2)")
-		If pos > 0 Then
+		If pos >= 0 Then
 			pos = temp.IndexOf("factor")
-			If pos > 0 Then
+			If pos >= 0 Then
 				' A (#2) tag in text containing "factor" becomes 6 when there is more than one
 				' carrier and 5 otherwise. In text containing "ratio" it becomes 2 for ownership 1
 				' and 3 for ownership 2.
@@ -1114,7 +1115,7 @@ Public Class frmResults
 				temp = temp.Replace("(#2)", answ)
 			Else
 				pos = temp.IndexOf("ratio")
-				If pos > 0 Then
+				If pos >= 0 Then
 					If pUserChoice.Ownership = 1 Then
 						answ = "2"
 					ElseIf pUserChoice.Ownership = 2 Then
@@ -1126,14 +1127,14 @@ Public Class frmResults
 		End If
 		
 		pos = temp.IndexOf("(#4)")
-		If pos > 0 Then
+		If pos >= 0 Then
 			idx = 200 + pUserChoice.FtCar
 			answ = idx.ToString
 			temp = temp.Replace("(#4)", answ)
 		End If
 		
 		pos = temp.IndexOf("(#5)")
-		If pos > 0 Then
+		If pos >= 0 Then
 			idx = 300 + pUserChoice.CommIdx
 			answ = idx.ToString
 			temp = temp.Replace("(#5)", answ)
