@@ -97,6 +97,8 @@ Public Class LibraryTests
         Assert.True(Long600(0) > Short300(0))
         ' A railroad missing from the file gives no costs.
         Assert.True(Engine(Units, "ZZZ", 300).Calculate().All(Function(Value) Value = 0))
+        ' So does an engine given no unit cost file.
+        Assert.True(Engine(Nothing, "AAA", 300).Calculate().All(Function(Value) Value = 0))
     End Sub
 
     <Fact>

@@ -111,8 +111,8 @@ Public Class MoveCost
         End Get
         Set(ByVal value As String)
             ' The table loads only once, so later CarrierID assignments are ignored. An id missing
-            ' from the table flags the object.
-            If Not bDataLoaded Then
+            ' from the table flags the object; with no table the object is flagged already.
+            If Not bDataLoaded And ETable IsNot Nothing Then
                 If ETable.RailroadAbbrevExists(value) Then
                     sCarrierID = value
                     ' A read failure leaves bDataLoaded False, so PrametersSet fails and Calculate
@@ -522,8 +522,9 @@ Public Class MoveCost
                 bPrvCarRent = True
                 ' A rent equal to the table default counts as not private, so PLCR applies no
                 ' overhead factor. On the first run PLCR replaces PdCarRent with the table rent,
-                ' so a value set here before the first Calculate is lost.
-                If PdCarRent = dEdata(318 + FtCarIdx) Then bPrvCarRent = False
+                ' so a value set here before the first Calculate is lost. Car type 18 has its
+                ' default in slot 20, as PLCR reads it.
+                If PdCarRent = dEdata(318 + If(FtCarIdx = 18, 20, FtCarIdx)) Then bPrvCarRent = False
             End If
         End Set
     End Property
