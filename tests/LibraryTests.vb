@@ -30,13 +30,14 @@ Public Class LibraryTests
     Private Function MakeUMF(Optional ByVal Part As String = "<DataYears Year=""2010"" Year1=""2009"" Year2=""2008"" Year3=""2007"" Year4=""2006""/>",
                              Optional ByVal Region As String = "Region=""WEST""") As String
         Dim FileName As String = Path.Combine(Directory.GetCurrentDirectory(), "test.umf.xml")
-        Dim Accounts As String = "<A4L203C1 " & Years & "/><A1L101C1 " & Years & "/>"
+        Dim Accounts As String = "<A4L203C1 " & Years & "/><A1L101C1 " & Years & "/><A2L1001C5 " & Years & "/>"
         File.WriteAllText(FileName,
             "<URCSInputData><!--test UMF-->" & Part &
             "<Indicies><Railroad Name=""AAA""><X IndexCode=""1"" " & String.Format(Years, 2) & "/></Railroad>" &
             "<Railroad Name=""EAST""><X IndexCode=""1"" " & String.Format(Years, 3) & "/></Railroad></Indicies>" &
             "<Dictionary><A4L203C1 AnnualizationPeriod=""12"" CompositeCode=""0"" PH2Code=""0"" SignCode=""0"" IndexCode=""1""/>" &
-            "<A1L101C1 AnnualizationPeriod=""1"" CompositeCode=""0"" PH2Code=""0"" SignCode=""0"" IndexCode=""1""/></Dictionary>" &
+            "<A1L101C1 AnnualizationPeriod=""1"" CompositeCode=""0"" PH2Code=""0"" SignCode=""0"" IndexCode=""1""/>" &
+            "<A2L1001C5 AnnualizationPeriod=""1"" CompositeCode=""0"" PH2Code=""0"" SignCode=""0"" IndexCode=""1""/></Dictionary>" &
             "<Railroad Name=""AAA"" Title=""AAA Railway"" Region=""EAST"">" & String.Format(Accounts, 10) & "</Railroad>" &
             "<Railroad Name=""BBB"" Title=""BBB Railway"" " & Region & ">" & String.Format(Accounts, 100) & "</Railroad>" &
             "<Railroad Name=""EAST"">" & String.Format(Accounts, 1000) & "</Railroad></URCSInputData>")
@@ -61,6 +62,8 @@ Public Class LibraryTests
         Assert.Equal({0, 10, 10, 10, 10, 10, 20, 20, 20, 20, 20}, UMF.Get_URCSAccount("A4L203C1"))
         Assert.Equal(UMF.Get_URCSAccount("A4L203C1"), UMF.Get_URCSWorktable(14020301))
         Assert.Equal({0, 1010, 1010, 1010, 1010, 1010, 3020, 3020, 3020, 3020, 3020}, UMF.Get_URCSAccount("A1L101C1"))
+        ' A name with its C at index 7 and a one-character code.
+        Assert.Equal(UMF.Get_URCSAccount("A1L101C1"), UMF.Get_URCSWorktable(12100105))
         Dim Account(10) As Double
         UMF.FWorktableAccount(14020301, Account)
         Assert.Equal({10, 10, 10, 10, 10, 20, 20, 20, 20, 20, 12}, Account)

@@ -147,8 +147,8 @@ namespace AlleDex
 		}
 		public double[] GetETableData(string RRName)
 		{
-			// Returns an all-zero array if the railroad is unknown. The name match here is case
-			// sensitive, unlike RailroadAbbrevExists.
+			// Returns an all-zero array if the railroad is unknown. The name match ignores case,
+			// as RailroadAbbrevExists does.
 			double[] ETable = new double[974];
 			if(RailroadAbbrevExists(RRName))
 			{
@@ -160,7 +160,7 @@ namespace AlleDex
 					XmlNode RailroadNode = MyXmlNodeList.Item(i);
 					XmlAttribute RailRoadName = RailroadNode.Attributes["Name"];
 					string RailRoad = RailRoadName.Value;
-					if(RailRoad.Trim() == RRName.Trim())
+					if(RailRoad.Trim().ToUpper() == RRName.Trim().ToUpper())
 					{
 						XmlNodeList nodechild = RailroadNode.ChildNodes;
 						ETable = ExtractArrayData(nodechild);

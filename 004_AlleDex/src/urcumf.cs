@@ -295,7 +295,7 @@ namespace AlleDex
 			int NameLen = WTName.Length - GRPstart - 1;
 			if(NameLen == 1)
 			{
-				address[7] = WTName[7];
+				address[7] = WTName[GRPstart+1];
 			}
 			else
 			{
