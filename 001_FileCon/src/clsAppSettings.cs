@@ -185,9 +185,10 @@ namespace FileCon
         }
         private void _OpenXMLFile()
         {
+            System.Xml.XmlTextReader XmlReader = null;
             try
             {
-                System.Xml.XmlTextReader XmlReader = new System.Xml.XmlTextReader(this.XMLFileName);
+                XmlReader = new System.Xml.XmlTextReader(this.XMLFileName);
                 // Clearing the resolver stops the reader from fetching external entities or DTDs
                 // referenced by the settings file.
                 XmlReader.XmlResolver = null;
@@ -203,6 +204,11 @@ namespace FileCon
                 // Any read failure, whether the file is missing or malformed, starts from an empty
                 // ApplicationSettings root. That root is written only by the next save.
                 this.m_xmlDocument.LoadXml("<?xml version=\"1.0\" encoding=\"UTF-8\"?>\r\n<ApplicationSettings>\r\n</ApplicationSettings>");
+            }
+            finally
+            {
+                // A reader left open by a failed load would hold the file.
+                if (XmlReader != null) XmlReader.Close();
             }
         }
         private string _GetSetting(string SectionName, string KeyName)
