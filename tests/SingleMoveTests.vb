@@ -198,6 +198,12 @@ Public Class SingleMoveTests
         Assert.StartsWith(""" 101"",", Lines(2))
         Assert.StartsWith(""" 111"",", Lines(12))
         Assert.StartsWith("""696"",", Lines(13))
+        ' The totals follow the move's own add-on choice, whatever the saved default says.
+        Dim Unsaved As New RailCost.clsCSVOutput(Move.UserChoices, 321, Units(Move), Hidden(Results, "dFvals"), Hidden(Results, "NumSegments"), False)
+        Using Writer As New StreamWriter(FileName)
+            Unsaved.ProcessTotals(Writer)
+        End Using
+        Assert.Equal(Lines.Skip(13), File.ReadAllLines(FileName))
         Move.Close()
     End Sub
 

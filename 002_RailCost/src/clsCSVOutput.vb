@@ -606,7 +606,8 @@ Public Class clsCSVOutput
             moveDefinition = GetSegment(Segment - 1)
             Dim hold As Double() = GetCost(Segment)
             tmpD1(Segment) = hold(0)
-            If AddJurisdictional = True Then
+            ' hold(319) is already 0 when JurisdictionalCharges is off.
+            If pUserChoice.JurisdictionalCharges = True Then
                 tmpD1(Segment) = hold(0) + hold(319)
             End If
             If Segment = 1 Then
