@@ -77,6 +77,12 @@ Public Class TextDocument
             _EndPage = (Value - 1)
         End Set
     End Property
+    ''' <summary>
+    ''' True where the line at Index ends its page. Lines past the flags' end have no flag.
+    ''' </summary>
+    Private Function PageEndsAt(ByVal Index As Integer) As Boolean
+        Return Index <= _PageControl.GetUpperBound(0) AndAlso _PageControl(Index)
+    End Function
 #Region " handling _Beginprint Event "
 
     ''****************************************************************************************************************************************
@@ -101,7 +107,7 @@ Public Class TextDocument
                     'Get to correct page
                     Do
                         srcDocument.Offset += 1
-                    Loop Until (srcDocument.Offset - 1 <= _PageControl.GetUpperBound(0) AndAlso _PageControl(srcDocument.Offset - 1) = True) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
+                    Loop Until PageEndsAt(srcDocument.Offset - 1) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
                     _PageNumber += 1  'increment page count by 1, you hit a page break (or end)
                 Loop
 
@@ -137,7 +143,7 @@ Public Class TextDocument
         fhead.Dispose()
 
         ' At least one line is taken per page. The loop ends when the next line would not fit, at
-        ' a page-break flag or at the end of Text. Lines past the flags' end have no flag.
+        ' a page-break flag or at the end of Text.
         Do
             'determien how many pages to print based on the page counter
             If Not srcDocument.PrinterSettings.PrintRange = Printing.PrintRange.AllPages Then
@@ -153,7 +159,7 @@ Public Class TextDocument
             End If
             'Add one line to the DependentPrintPosition
             srcDocument.Offset += 1
-        Loop Until topMargin + lineHeight > e.MarginBounds.Bottom Or (srcDocument.Offset - 1 <= _PageControl.GetUpperBound(0) AndAlso _PageControl(srcDocument.Offset - 1)) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
+        Loop Until topMargin + lineHeight > e.MarginBounds.Bottom Or PageEndsAt(srcDocument.Offset - 1) Or srcDocument.Offset > srcDocument.Text.GetUpperBound(0)
 
 
         'if the TextDocument.Printposition is < Lines to be printed then print another page
