@@ -66,23 +66,20 @@ namespace FileCon
         {
             int i = 0;
             string[] strResult = null;
-            System.Xml.XmlNode XMLSection;
             System.Xml.XmlNodeList xmlSections = this.m_xmlDocument.SelectNodes("//Section");
             if (xmlSections != null)
             {
-                // Count - 1 + 1 is just Count. Three sections give a three-element array, and zero
-                // sections give an empty array, not null.
-                strResult = new string[xmlSections.Count - 1 + 1];
-                foreach (System.Xml.XmlNode XMLSection_loopVariable in xmlSections)
+                // Three sections give a three-element array, and zero sections give an empty
+                // array, not null.
+                strResult = new string[xmlSections.Count];
+                foreach (System.Xml.XmlNode XMLSection in xmlSections)
                 {
-                    XMLSection = XMLSection_loopVariable;
                     // Every Section must carry a Name attribute, or this indexer returns null and
                     // the read fails.
                     strResult[i] = XMLSection.Attributes["Name"].Value;
                     i = i + 1;
                 }
             }
-            XMLSection = null;
             xmlSections = null;
             return strResult;
         }
@@ -91,7 +88,6 @@ namespace FileCon
         {
             int i = 0;
             string[,] strResult = null;
-            System.Xml.XmlNode XMLKey;
             System.Xml.XmlNodeList xmlKeys;
             System.Xml.XmlNode xmlSection = this.m_xmlDocument.SelectSingleNode("//Section[@Name='" + SectionName + "']");
 
@@ -104,10 +100,9 @@ namespace FileCon
                 {
                     // There is one row per Key and column 0 holds the name, column 1 the value.
                     // Both attributes must be present on every Key.
-                    strResult = new string[xmlKeys.Count - 1 + 1, 2];
-                    foreach (System.Xml.XmlNode XMLKey_loopVariable in xmlKeys)
+                    strResult = new string[xmlKeys.Count, 2];
+                    foreach (System.Xml.XmlNode XMLKey in xmlKeys)
                     {
-                        XMLKey = XMLKey_loopVariable;
                         strResult[i, 0] = XMLKey.Attributes["Name"].Value;
                         strResult[i, 1] = XMLKey.Attributes["Value"].Value;
                         i += 1;
@@ -149,15 +144,12 @@ namespace FileCon
         }
         public string GetSettingStr(string SectionName, string KeyName, string DefaultValue)
         {
-            string varResult;
-
             string strOldSetting = this._GetSetting(SectionName, KeyName);
             if (strOldSetting == NOTFOUND)
             {
                 strOldSetting = DefaultValue;
             }
-            varResult = strOldSetting;
-            return varResult;
+            return strOldSetting;
         }
         public void SaveSettingStr(string SectionName, string KeyName, string Setting)
         {
@@ -165,7 +157,7 @@ namespace FileCon
         }
         public void SaveSettingInt(string SectionName, string KeyName, int Setting)
         {
-            string strSetting = Microsoft.VisualBasic.CompilerServices.Conversions.ToString(Setting);
+            string strSetting = Setting.ToString();
             this._SaveSetting(SectionName, KeyName, strSetting);
         }
         private string _ApplicationDirectory()
@@ -229,7 +221,7 @@ namespace FileCon
                 }
                 else
                 {
-                    varResult = (string)XMLKey.Attributes["Value"].Value;
+                    varResult = XMLKey.Attributes["Value"].Value;
                 }
             }
             XMLKey = null;
@@ -278,15 +270,14 @@ namespace FileCon
             {
                 try
                 {
-                    System.Xml.XmlNode temp_XMLKey = this.m_xmlDocument.CreateNode(System.Xml.XmlNodeType.Element, "Key", "");
+                    XMLKey = this.m_xmlDocument.CreateNode(System.Xml.XmlNodeType.Element, "Key", "");
                     XMLAttribute = this.m_xmlDocument.CreateAttribute("Name");
                     XMLAttribute.Value = KeyName;
-                    temp_XMLKey.Attributes.SetNamedItem(XMLAttribute);
+                    XMLKey.Attributes.SetNamedItem(XMLAttribute);
                     XMLAttribute = this.m_xmlDocument.CreateAttribute("Value");
                     XMLAttribute.Value = Setting;
-                    temp_XMLKey.Attributes.SetNamedItem(XMLAttribute);
-                    XMLSection.AppendChild(temp_XMLKey);
-                    XMLKey = temp_XMLKey;
+                    XMLKey.Attributes.SetNamedItem(XMLAttribute);
+                    XMLSection.AppendChild(XMLKey);
                 }
                 catch (Exception e)
                 {
