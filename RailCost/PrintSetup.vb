@@ -36,7 +36,6 @@ Public Class PrintSetup
     Private Sub Format(ByVal Value As String, ByVal StLoc As Integer, ByVal Len As Integer, ByVal PadRight As Boolean)
         'general format routine
         'in VB, the string is copied in to a mutable StringBuilder class
-        Dim Strng As String
         Dim idx As Integer
         Dim sz As Integer
         ' Nothing or an empty value changes nothing, not even filler spaces.
@@ -61,7 +60,6 @@ Public Class PrintSetup
                 If PadRight Then CurLine.Append(Value.PadLeft(Len)) Else CurLine.Append(Value.PadRight(Len))
             End If
             CurLoc = CurLine.Length   'increment the current Location
-            Strng = CurLine.ToString
         End If
     End Sub
 
@@ -94,12 +92,12 @@ Public Class PrintSetup
 
     Public ReadOnly Property OutputReport() As Report
         Get
-            Dim strlings() As String
+            Dim Lines() As String
             ' Unlike OutputText this does not add the current line, so an unfinished line is left
             ' out.
-            strlings = CType(Rpt.ToArray(GetType(System.String)), String())
+            Lines = CType(Rpt.ToArray(GetType(System.String)), String())
             ' The Report shares this PageControl array, so later NewPage calls also change it.
-            Dim Output As New Report(strlings, PageControl)
+            Dim Output As New Report(Lines, PageControl)
             Return Output
         End Get
     End Property

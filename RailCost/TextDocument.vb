@@ -5,7 +5,7 @@ Public Class TextDocument
     Inherits System.Drawing.Printing.PrintDocument
 
     'Font to print in
-    Dim lstInfo As Font
+    Dim PrintFont As Font
     'Array to hold the Text
     Private _Text() As String
     ''' <summary>
@@ -29,7 +29,7 @@ Public Class TextDocument
         Me.Text = PrintOutput.Text
         _PageControl = PrintOutput.PageControl
         'Set the Font
-        lstInfo = New Font("Courier New", FontSize, FontStyle.Regular, GraphicsUnit.Point, 0)
+        PrintFont = New Font("Courier New", FontSize, FontStyle.Regular, GraphicsUnit.Point, 0)
         _fhead = New Font("Courier New", FontSize, FontStyle.Bold, GraphicsUnit.Pixel)
 
     End Sub
@@ -132,7 +132,7 @@ Public Class TextDocument
         ' The 40 is added inside the margin bounds, in the Graphics page units.
         Dim topMargin As Single = e.MarginBounds.Top + 40
         'Find the Height of the font
-        Dim lineHeight As Single = lstInfo.GetHeight(e.Graphics)
+        Dim lineHeight As Single = PrintFont.GetHeight(e.Graphics)
         'set new header font
         Dim fhead As New Font("Courier New", 14, FontStyle.Bold, GraphicsUnit.Pixel)
         'place page indicator (number) in header
@@ -150,11 +150,11 @@ Public Class TextDocument
                 ' Lines outside the range still advance Offset but are not drawn.
                 If srcDocument.PageNumber <= _EndPage And srcDocument.PageNumber >= srcDocument.StartPage Then
                     'Print one line of the Text to be printed. Every line is printed at newly incremented Y position
-                    e.Graphics.DrawString(srcDocument.Text(srcDocument.Offset), lstInfo, Brushes.Black, leftMargin, topMargin)
+                    e.Graphics.DrawString(srcDocument.Text(srcDocument.Offset), PrintFont, Brushes.Black, leftMargin, topMargin)
                     topMargin += lineHeight
                 End If
             Else  'print all pages form start
-                e.Graphics.DrawString(srcDocument.Text(srcDocument.Offset), lstInfo, Brushes.Black, leftMargin, topMargin)
+                e.Graphics.DrawString(srcDocument.Text(srcDocument.Offset), PrintFont, Brushes.Black, leftMargin, topMargin)
                 topMargin += lineHeight
             End If
             'Add one line to the DependentPrintPosition
