@@ -39,10 +39,8 @@ Public Class frmBatchControl
 
 #Region " Menu Strip Events "
 	Private Sub mOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mOpen.Click
-		Dim logicbool As Boolean
-		logicbool = UserDialogFile()
 		' Moves are costed from the unit factors the batch processor was built with.
-		If logicbool Then
+		If UserDialogFile() Then
 			BatchProcess = New clsBatchMoves(EtableData)
 			BatchProcess.UpdateDefaultValues(FileControlName)
 		End If
@@ -55,7 +53,7 @@ Public Class frmBatchControl
 
 	Private Sub mnuDataDefaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDataDef.Click
 
-		Dim frmDefaultOptions As Object = New frmBatchOptions(Me)
+		Dim frmDefaultOptions As New frmBatchOptions(Me)
 		Me.Enabled = False
 		frmDefaultOptions.ShowDialog()
 
@@ -172,9 +170,7 @@ Public Class frmBatchControl
 #Region " Process button click event "
 
 	Private Sub btnProcess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProcess.Click
-		Dim completion As Boolean
-		completion = ProcessRailMoves()
-		If completion Then
+		If ProcessRailMoves() Then
 			BtnQuit.Text = "Done"
 			BtnQuit.Select()
 		End If
@@ -277,17 +273,17 @@ Public Class frmBatchControl
 
 	Private Sub InitializeProgram()
 		' To set up selections and such logic
-		Dim TimeDialogDisplayed As Boolean = False
+		Dim DataFileLoaded As Boolean = False
 
 		FileSettings = New clsAppSettings(FileControlName)
 
-		TimeDialogDisplayed = GetInitialDataFile()
+		DataFileLoaded = GetInitialDataFile()
 
-		If Not TimeDialogDisplayed Then
+		If Not DataFileLoaded Then
 			' Reached only when the stored data file did not load. The form closes when the picked
 			' file also fails.
-			If TimeDialogDisplayed = UserDialogFile() Then
-				If Not TimeDialogDisplayed Then
+			If DataFileLoaded = UserDialogFile() Then
+				If Not DataFileLoaded Then
 					Me.Close()
 					Exit Sub
 				End If
@@ -312,36 +308,34 @@ Public Class frmBatchControl
 	Private Function GetInitialDataFile() As Boolean
 
 		' Open the file
-		Dim dir2 As String, inputfile As String
-		Dim x2 As Exception
+		Dim InputDirectory As String, inputfile As String
 		Try
 			inputfile = FileSettings.GetSettingStr(FileControlName, "Input File", "")
 
-		Catch x2
+		Catch ex As Exception
 
-			MessageBox.Show(x2.Message.ToString)
+			MessageBox.Show(ex.Message)
 			inputfile = ""
 
 		End Try
 
-		Dim x3 As Exception
 		' An empty stored file name skips loading and returns False, which leads to the file
 		' dialog.
 		If inputfile.Length > 0 Then
 			Try
 
-				dir2 = FileSettings.GetSettingStr(FileControlName, "Input Directory", "")
+				InputDirectory = FileSettings.GetSettingStr(FileControlName, "Input Directory", "")
 
 				' Relies on the stored directory ending in a backslash, as GetPathName saves it.
-				RailProcessingFile = dir2 & inputfile
+				RailProcessingFile = InputDirectory & inputfile
 
 				If OpenEtableFileLogic() Then
 					Return True
 				End If
 
-			Catch x3
+			Catch ex As Exception
 
-				MessageBox.Show(x3.Message.ToString & x3.StackTrace.ToString)
+				MessageBox.Show(ex.Message & ex.StackTrace)
 
 			End Try
 		End If
@@ -378,7 +372,6 @@ Public Class frmBatchControl
 		Dim fileDialog As New OpenFileDialog
 		Dim DirectoryName As String
 		Dim FileNameOnly As String
-		Dim logicbool As Boolean
 
 		Me.Enabled = False
 		DirectoryName = "C:\"
@@ -387,7 +380,7 @@ Public Class frmBatchControl
 
 		fileDialog.InitialDirectory = FileSettings.GetSettingStr("MoveCost", "Input Directory", DirectoryName)
 		Me.Enabled = True
-		Dim x1 As Object, x2 As Object
+		Dim NameStart, PathLength As Integer
 
 		If fileDialog.ShowDialog() = DialogResult.OK Then
 
@@ -398,15 +391,13 @@ Public Class frmBatchControl
 			DirectoryName = GetPathName(RailProcessingFile)
 			FileSettings.SaveSettingStr(FileControlName, "Input Directory", DirectoryName)
 
-			x1 = RailProcessingFile.LastIndexOf("\") + 1
-			x2 = RailProcessingFile.Length
-			FileNameOnly = RailProcessingFile.Substring(x1, x2 - x1)
+			NameStart = RailProcessingFile.LastIndexOf("\") + 1
+			PathLength = RailProcessingFile.Length
+			FileNameOnly = RailProcessingFile.Substring(NameStart, PathLength - NameStart)
 
 			FileSettings.SaveSettingStr(FileControlName, "Input File", FileNameOnly)
 
-			logicbool = OpenEtableFileLogic()
-
-			If logicbool Then
+			If OpenEtableFileLogic() Then
 
 				Return True
 
@@ -487,7 +478,6 @@ Public Class frmBatchControl
 
 	Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
 
-		Dim frmAboutScreen As New frmAbout
 		My.Forms.frmAbout.Show()
 
 	End Sub

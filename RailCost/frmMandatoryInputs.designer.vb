@@ -17,7 +17,7 @@ Partial Class frmMandatoryInputs
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents lblRailroad As System.Windows.Forms.Label
-    Friend WithEvents lblDistancelblDistance As System.Windows.Forms.Label
+    Friend WithEvents lblDistance As System.Windows.Forms.Label
     Friend WithEvents lblShipment As System.Windows.Forms.Label
     Friend WithEvents lblURCS As System.Windows.Forms.Label
     Friend WithEvents lblSTB As System.Windows.Forms.Label
@@ -73,7 +73,7 @@ Partial Class frmMandatoryInputs
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMandatoryInputs))
         Me.txtMiles = New System.Windows.Forms.TextBox
         Me.lblRailroad = New System.Windows.Forms.Label
-        Me.lblDistancelblDistance = New System.Windows.Forms.Label
+        Me.lblDistance = New System.Windows.Forms.Label
         Me.lblShipment = New System.Windows.Forms.Label
         Me.lblURCS = New System.Windows.Forms.Label
         Me.lblSTB = New System.Windows.Forms.Label
@@ -142,15 +142,15 @@ Partial Class frmMandatoryInputs
         Me.lblRailroad.Text = "Railroad"
         Me.lblRailroad.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'lblDistancelblDistance
+        'lblDistance
         '
-        Me.lblDistancelblDistance.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblDistancelblDistance.Location = New System.Drawing.Point(232, 144)
-        Me.lblDistancelblDistance.Name = "lblDistancelblDistance"
-        Me.lblDistancelblDistance.Size = New System.Drawing.Size(72, 16)
-        Me.lblDistancelblDistance.TabIndex = 25
-        Me.lblDistancelblDistance.Text = "Distance"
-        Me.lblDistancelblDistance.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblDistance.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDistance.Location = New System.Drawing.Point(232, 144)
+        Me.lblDistance.Name = "lblDistance"
+        Me.lblDistance.Size = New System.Drawing.Size(72, 16)
+        Me.lblDistance.TabIndex = 25
+        Me.lblDistance.Text = "Distance"
+        Me.lblDistance.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblShipment
         '
@@ -555,7 +555,7 @@ Partial Class frmMandatoryInputs
         Me.Controls.Add(Me.lblURCS)
         Me.Controls.Add(Me.lblSTB)
         Me.Controls.Add(Me.lblShipment)
-        Me.Controls.Add(Me.lblDistancelblDistance)
+        Me.Controls.Add(Me.lblDistance)
         Me.Controls.Add(Me.lblRailroad)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Menu = Me.mnuMain

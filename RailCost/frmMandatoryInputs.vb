@@ -86,7 +86,7 @@ Public Class frmMandatoryInputs
     End Sub
 
     Private Sub btnDetailed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDetailed.Click
-        Dim DetailedCost As Object
+        Dim DetailedCost As frmDetailed
         Dim Results(NUMFVALS) As Double
         Dim i As Integer
 
@@ -277,11 +277,11 @@ Public Class frmMandatoryInputs
     End Sub
 
     Private Sub mnuDataDefaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDataDef.Click
-        Dim UserOptions As Object
+        Dim UserOptions As frmOptions
 
         UserOptions = New frmOptions(Me)
         Me.Enabled = False
-        UserOptions.showdialog()
+        UserOptions.ShowDialog()
         ' Settings are reloaded because the options dialog may have saved new defaults.
         FileSettings = New FileCon.clsAppSettings(FileControlName)
         ' Defaults are reapplied only when the car type selection index is above 0.
@@ -365,7 +365,6 @@ Public Class frmMandatoryInputs
     Private Function CalculateCosts(ByVal SegIndex As Integer) As Double()
         Dim SegmentIndex As Integer
         Dim RailResults(NUMFVALS) As Double
-        Dim RailUnitCostInfo As CaldaVia.MoveCost
         Dim ResultDef As CaldaVia.MoveCost
         Dim NewSeg As Boolean = False
         Dim ShipTypeChanged As Boolean = False
@@ -386,7 +385,7 @@ Public Class frmMandatoryInputs
             ' built when this segment has no entry yet (Count equals its zero-based index) or when
             ' the shipment size differs from the one last calculated; then it replaces the entry.
             If ShipTypeChanged Or UserChoices.URCS.Count = SegmentIndex Then
-                ResultDef = New CaldaVia.MoveCost(CType(EtableData, AlleDex.UnitFactors))
+                ResultDef = New CaldaVia.MoveCost(EtableData)
                 NewSeg = (UserChoices.URCS.Count = SegmentIndex)
                 If Not NewSeg Then UserChoices.URCS(SegmentIndex) = ResultDef
                 CurrentShipmentType = UserChoices.MoveIdx
@@ -394,14 +393,13 @@ Public Class frmMandatoryInputs
                 ' A change of car ownership or to Single size replaces the cached object for this
                 ' segment, so no earlier calculation state is kept.
                 If ownershipChanged Then
-                    ResultDef = New CaldaVia.MoveCost(CType(EtableData, AlleDex.UnitFactors))
+                    ResultDef = New CaldaVia.MoveCost(EtableData)
                     UserChoices.URCS(SegmentIndex) = ResultDef
                 End If
                 ResultDef = CType(UserChoices.URCS(SegmentIndex), CaldaVia.MoveCost)
             End If
             'Populate Move Cost Structure 
-            RailUnitCostInfo = ResultDef
-            With RailUnitCostInfo
+            With ResultDef
                 .CarrierID = UserChoices.Carrier(SegmentIndex)
                 .ShipmentType = UserChoices.ShipType(SegmentIndex)
                 .Distance = UserChoices.Distance(SegmentIndex)
@@ -567,7 +565,7 @@ Public Class frmMandatoryInputs
 
     Private Function UserDialogFile() As Boolean
         Dim myPath As String
-        Dim TempLength As String
+        Dim DirectoryName As String
 
         SetMoveControlEnabled(False)
         Me.Enabled = False
@@ -587,20 +585,18 @@ Public Class frmMandatoryInputs
             Me.Refresh()
             RailProcessingFile = GetInputDataFile.FileName
             GetInputDataFile.Dispose()
-            TempLength = GetPathName(RailProcessingFile)
-            FileSettings.SaveSettingStr(FileControlName, "Input Directory", TempLength)
-            Dim x, y As Object, WS As String
-            x = RailProcessingFile.LastIndexOf("\") + 1
-            y = RailProcessingFile.Length
-            WS = RailProcessingFile.Substring(x, y - x)
+            DirectoryName = GetPathName(RailProcessingFile)
+            FileSettings.SaveSettingStr(FileControlName, "Input Directory", DirectoryName)
+            Dim NameStart, PathLength As Integer, FileNameOnly As String
+            NameStart = RailProcessingFile.LastIndexOf("\") + 1
+            PathLength = RailProcessingFile.Length
+            FileNameOnly = RailProcessingFile.Substring(NameStart, PathLength - NameStart)
             ' The directory and the file name are saved as separate settings before the file is
             ' opened.
-            FileSettings.SaveSettingStr(FileControlName, "Input File", WS)
+            FileSettings.SaveSettingStr(FileControlName, "Input File", FileNameOnly)
 
             If OpenEtableFileLogic() Then
                 InputDataFile = FileSettings.GetSettingStr(FileControlName, "Input File", "")
-                Dim mytest As Point
-                mytest = cboRailRoad.Location
                 SetMoveControlEnabled(True)
             Else
                 Return False
@@ -760,7 +756,6 @@ Public Class frmMandatoryInputs
     End Sub
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
-        Dim AboutScreen As Object = New frmAbout
         My.Forms.frmAbout.Show()
     End Sub
 
