@@ -462,13 +462,12 @@ EndIt:
     End Function
 
     ''' <summary>
-    ''' fc is typed Object, so the GetSettingInt calls are bound at run time. When a setting is
-    ''' missing, the defaults given here apply; they differ from the field initializers, with 1
+    ''' When a setting is missing, the defaults given here apply; they differ from the field initializers, with 1
     ''' against 50 for LowUnitTrainCars and 200 against 250 for MaxTonsperFtCar.
     ''' </summary>
     Sub UpdateDefaultValues(ByVal FileControlName As String)
         Dim ReturnValue As Integer
-        Dim fc As Object = New FileCon.clsAppSettings(FileControlName)
+        Dim fc As New FileCon.clsAppSettings(FileControlName)
 
         ReturnValue = fc.GetSettingInt(FileControlName, "Jurisdictional Calculation", 1)
         Residual = False
@@ -494,7 +493,6 @@ EndIt:
         Dim sReturnValue As String = "True"
         DecodeCommands = DecodeRecord(InputStatement, CChar(" "))
         VarCounter = 0
-        Dim VarLow As Integer
         If DecodeCommands.Length = 0 Then Return "Blank lines are not allowed in the input file."
         If DecodeCommands(VarCounter) = "COMMENT" Then
             Return "True"
@@ -551,7 +549,6 @@ EndIt:
 
         Dim DecodeCommands() As String = DecodeRecord(InputStatement, CChar(" "))
         VarCounter = 0
-        Dim VarLow As Integer
         If DecodeCommands.Length = 0 Then Return False
 
         If DecodeCommands(VarCounter) = "COMMENT" Then
@@ -650,7 +647,6 @@ EndIt:
     Private Function isNewRailroad(ByVal Commands() As String) As Boolean
         Dim J As Integer
         Dim I As Integer = 1
-        Dim HoldCommand As String
         If Commands(0) = "NEW" Then
             OldRR = ""
             I = 2

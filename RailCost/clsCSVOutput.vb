@@ -16,8 +16,8 @@ Public Class clsCSVOutput
         Dim tblLine As String
         Dim I2 As Integer
     End Structure
-    Private QUOTE As String = New String("""")
-    Private DELIMITER As String = New String(",")
+    Private QUOTE As String = """"
+    Private DELIMITER As String = ","
     Private pUserChoice As clsMoveDef = New clsMoveDef
     Private NUMFVALS As Integer
     Private pETableData As AlleDex.UnitFactors
@@ -79,7 +79,7 @@ Public Class clsCSVOutput
 
     Public Function GenerateHeader() As String
         Dim Results As New System.Text.StringBuilder
-        Dim Idx As New Integer
+        Dim Idx As Integer
         Results.Append(QUOTE & "LINE" & QUOTE & DELIMITER)
         Results.Append(QUOTE & "DESCRIPTION" & QUOTE & DELIMITER)
         Results.Append(QUOTE & "SOURCE" & QUOTE & DELIMITER)
@@ -756,8 +756,8 @@ Public Class clsCSVOutput
     End Function
 
     Private Function wildcardScruber(ByVal orig As String) As String
-        Dim scrubed As String = New String("")
-        Dim Val As New String("")
+        Dim scrubed As String = ""
+        Dim Val As String = ""
         scrubed = orig
         If scrubed.IndexOf("(#1)") > 0 Then
             Dim i As Integer = 100 + pUserChoice.FtCar

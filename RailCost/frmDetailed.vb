@@ -1786,7 +1786,6 @@ Public Class frmDetailed
         Dim Ty As String
         Dim Tl As Integer
         Dim Cntr As Integer = sender.controls.count()
-        Dim SCount As Integer
         Dim Box As Object
         Dim Ctrl As String
         Dim Idx As Integer
@@ -1870,7 +1869,6 @@ Public Class frmDetailed
         Dim Ty As String
         Dim Tl As Integer
         Dim Cntr As Integer = sender.controls.count()
-        Dim SCount As Integer
         Dim Box As Object
         Dim Ctrl As String
         Dim Idx As Integer
@@ -1981,7 +1979,6 @@ Public Class frmDetailed
         Dim Ty As String
         Dim Tl As Integer
         Dim Cntr As Integer = sender.controls.count()
-        Dim SCount As Integer
         Dim Box As Object
         Dim Ctrl As String
         Dim Idx As Integer
@@ -2129,7 +2126,6 @@ Public Class frmDetailed
         Dim Ty As String
         Dim Tl As Integer
         Dim Cntr As Integer = sender.controls.count()
-        Dim SCount As Integer
         Dim Box As Object
         Dim Ctrl As String
         Dim Idx As Integer
@@ -2221,7 +2217,6 @@ Public Class frmDetailed
         Dim Ty As String
         Dim Tl As Integer
         Dim Cntr As Integer = sender.controls.count()
-        Dim SCount As Integer
         Dim Box As Object
         Dim Ctrl As String
         Dim Idx As Integer

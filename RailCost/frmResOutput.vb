@@ -43,7 +43,6 @@ Public Class frmResOutput
         Dim i As Integer
         Dim OutputItem As New System.Text.StringBuilder(100)
         Dim OutputIndex As Integer
-        Dim OutputStrg As String
         Dim Up As Integer
 
         ' The P flags are written ahead of the item codes. Their prefix letter is P, so loading
@@ -64,8 +63,7 @@ Public Class frmResOutput
                 ' Index equals i here, so the code is taken from the ControlLoc entry at the same
                 ' position.
                 OutputIndex = lstOutput.Items(i).Index
-                OutputStrg = OutputValue(OutputIndex)
-                OutputItem.Append(OutputStrg)
+                OutputItem.Append(OutputValue(OutputIndex))
                 If i < Up Then OutputItem.Append(",")
             Next
 
@@ -126,8 +124,8 @@ Public Class frmResOutput
     End Sub
 
     Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
-        Dim i, j, u, t, p As Integer
-        Dim PrefixStr, OutputStr As String
+        Dim i, j, u, p As Integer
+        Dim PrefixStr As String
 
         If lstOutput.SelectedItems.Count > 0 Then
             j = lstOutput.SelectedItems.Count - 1
@@ -149,9 +147,6 @@ Public Class frmResOutput
                     lstCost.Items(p).ForeColor = NormalLine
                 End If
                 lstOutput.SelectedItems(i).Remove()
-                ' ControlLoc has not changed yet, so u still points at the code of the row just
-                ' removed.
-                OutputStr = OutputValue(u)
                 ControlLoc.RemoveAt(u)
             Next
         End If
@@ -214,7 +209,7 @@ Public Class frmResOutput
         Dim Mandatory As New ArrayList
         Dim Detailed As New ArrayList
         Dim PrefixStr, CostText As String
-        Dim clsRail As New clsSupport
+        Dim Support As New clsSupport
         Dim WidthTotal As Integer
         Dim WidthLine, WidthTitle As Integer
         Dim ListItem As ListViewItem
@@ -231,7 +226,7 @@ Public Class frmResOutput
         lstCost.Columns.Add("Line", WidthLine, HorizontalAlignment.Left)
         lstOutput.Columns.Add("Output Choice", WidthTotal, HorizontalAlignment.Left)
 
-        clsRail.FillMandatory(Mandatory)
+        Support.FillMandatory(Mandatory)
 
         With lstMandatory
             .BeginUpdate()
@@ -242,7 +237,7 @@ Public Class frmResOutput
             .EndUpdate()
         End With
 
-        clsRail.FillDetailed(Detailed)
+        Support.FillDetailed(Detailed)
 
         With lstDetailed
             .BeginUpdate()

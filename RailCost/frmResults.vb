@@ -11,7 +11,7 @@ Imports FileCon
 ''' </summary>
 Public Class frmResults
 	Private TotalSegmentsAllowed As Integer = 6
-	Private TotalColmums As Integer = 100
+	Private TotalColumns As Integer = 100
 	Private ColumnDataStart As Integer = 47
 	Private ColumnDisplacement As Integer = 13
 	Private NUMFVALS As Integer = 321
@@ -55,15 +55,15 @@ Public Class frmResults
 	End Sub
 	
 	Private Sub btnFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFile.Click
-		Dim file As String = New String("")
-		Dim frmMyFile As SaveFileDialog = New SaveFileDialog	
+		Dim file As String = ""
+		Dim fileDialog As New SaveFileDialog	
 		Dim MyCsvFileStream As StreamWriter
 		
-		frmMyFile.Filter = "CSV|*.csv"
-		frmMyFile.FilterIndex = 0
-		frmMyFile.InitialDirectory = LocalFileDirectory
-		If frmMyFile.ShowDialog() = Windows.Forms.DialogResult.OK Then
-			file = frmMyFile.FileName
+		fileDialog.Filter = "CSV|*.csv"
+		fileDialog.FilterIndex = 0
+		fileDialog.InitialDirectory = LocalFileDirectory
+		If fileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+			file = fileDialog.FileName
 			' Keeps everything up to and including the last backslash. For example, "a\b\run.csv"
 			' is remembered as "a\b\".
 			LocalFileDirectory = file.Substring(0, file.LastIndexOf("\") + 1)
@@ -143,12 +143,12 @@ Public Class frmResults
 	''' </summary>
 	Private Sub btnNewPrint(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim rp As Report
-		Dim XlineSpacing As Integer = 10
+		Dim FontSize As Integer = 10
 		If NumSegments > 3 Then
-			XlineSpacing = 8
+			FontSize = 8
 		End If
 		rp = prt.OutputReport
-		Dim myTextDocument As New TextDocument(rp, XlineSpacing)
+		Dim myTextDocument As New TextDocument(rp, FontSize)
 		AddHandler myTextDocument.PrintPage, AddressOf myTextDocument._PrintPage
 		Try
 			Dim PrintDialog1 As New System.Windows.Forms.PrintDialog
@@ -200,8 +200,7 @@ Public Class frmResults
 		Dim Filename As String
 		Dim CostCalc As CaldaVia.MoveCost
 		Dim ButtonSetting As Integer
-		Dim CostElementFile As FileStream
-		Dim DummyItem As Object
+		Dim OutputAttributes As String
 		Dim dMyFvals(NUMFVALS) As Double
 		Dim Counter As Integer
 
@@ -235,8 +234,8 @@ Public Class frmResults
 			AddJurisdictional = False
 		End If
 		
-		DummyItem = cls.GetSettingStr(FileControlName, "User Defined Output Attributes", "None")
-		If Not DummyItem = "None" Then
+		OutputAttributes = cls.GetSettingStr(FileControlName, "User Defined Output Attributes", "None")
+		If Not OutputAttributes = "None" Then
 			btnFile.Enabled = True
 		End If
 
@@ -263,16 +262,15 @@ Public Class frmResults
 		ComputeDetailed()
 		ComputeTotal()
 		Dim rp As Report
-		Dim XlineSpacing As Object
-		XlineSpacing = 10
-		' More than three segments make the lines wider, so a smaller line spacing is used.
+		Dim FontSize As Integer = 10
+		' More than three segments make the lines wider, so a smaller font is used.
 		If NumSegments > 3 Then
-			XlineSpacing = 8
+			FontSize = 8
 		End If
 		
 		
 		rp = prt.OutputReport
-		Dim myTextDocument As New TextDocument(rp, XlineSpacing)
+		Dim myTextDocument As New TextDocument(rp, FontSize)
 		AddHandler myTextDocument.PrintPage, AddressOf myTextDocument._PrintPage
 		
 		Try
@@ -303,12 +301,12 @@ Public Class frmResults
 		Me.ComputeDetailed()
 		Me.ComputeTotal()
 
-		Dim XlineSpacing As Integer = 10
+		Dim FontSize As Integer = 10
 		If NumSegments > 3 Then
-			XlineSpacing = 8
+			FontSize = 8
 		End If
 		Dim rp As Report = prt.OutputReport
-		Dim myTextDocument As New TextDocument(rp, XlineSpacing)
+		Dim myTextDocument As New TextDocument(rp, FontSize)
 		AddHandler myTextDocument.PrintPage, AddressOf myTextDocument._PrintPage
 		Try
 			Dim toolButton0 As New System.Windows.Forms.ToolStripButton
@@ -319,7 +317,6 @@ Public Class frmResults
 			toolButton0.Visible = False
 			
 			Dim bPrinterSelectButtonFound As Boolean = False
-			bPrinterSelectButtonFound = False
 			For Each mytool As System.Windows.Forms.ToolStripItem In CType(Me.prtPreviewDialog.Controls(1), System.Windows.Forms.ToolStrip).Items
 				If (mytool.Text = "Select Printer") Then
 					bPrinterSelectButtonFound = True
@@ -502,22 +499,22 @@ Public Class frmResults
 		prt.FMT("----------", 54)
 		prt.FMT("-------------", 66)
 		prt.NewLine()
-		Dim AccumlateCost(4) As Double
+		Dim AccumulatedCost(4) As Double
 
 		For Column = 1 To NumSegments
 			CostCalc = GetSegment(Column)
 			CostArray = GetCost(Column)
 			prt.FMT(CostCalc.CarrierID, 1, 20, False)
 			prt.FMT(CostArray(0).ToString("C2"), 26, 10, True)
-			AccumlateCost(1) = AccumlateCost(1) + CostArray(0)
+			AccumulatedCost(1) = AccumulatedCost(1) + CostArray(0)
 			' The value at index 274 is multiplied by pUserChoice(Column) for the segment. The
 			' detail and totals sections apply the same product, so the three sections agree.
 			VCCost = pUserChoice(Column) * (CostArray(274))
-			AccumlateCost(2) = AccumlateCost(2) + VCCost
+			AccumulatedCost(2) = AccumulatedCost(2) + VCCost
 			prt.FMT(VCCost.ToString("C2"), 40, 7, True)
 			prt.FMT(CostArray(319).ToString("C2"), 54, 10, True)
 			TotalLossandDamageAdjustment = TotalLossandDamageAdjustment + CostArray(319)
-			AccumlateCost(3) = AccumlateCost(3) + CostArray(319)
+			AccumulatedCost(3) = AccumulatedCost(3) + CostArray(319)
 			' Segment total = base cost + loss and damage + ex parte adjustment. Index 319 is
 			' already 0 when JurisdictionalCharges is off.
 			TotalCost = CostArray(0) + VCCost + CostArray(319)
@@ -529,9 +526,9 @@ Public Class frmResults
 		prt.NewLine()
 		If NumSegments > 1 Then
 			prt.FMT("Total Costs for Move", 1, 20, False)
-			prt.FMT(AccumlateCost(1).ToString("C2"), 26, 10, True)
-			prt.FMT(AccumlateCost(2).ToString("C2"), 40, 7, True)
-			prt.FMT(AccumlateCost(3).ToString("C2"), 54, 10, True)
+			prt.FMT(AccumulatedCost(1).ToString("C2"), 26, 10, True)
+			prt.FMT(AccumulatedCost(2).ToString("C2"), 40, 7, True)
+			prt.FMT(AccumulatedCost(3).ToString("C2"), 54, 10, True)
 			prt.FMT(TotalVariableCost.ToString("C2"), 66, 13, True)
 			prt.NewLine()
 		End If
@@ -572,13 +569,12 @@ Public Class frmResults
 		prt.NewLine()
 		prt.NewLine()
 
-		Dim myArray As New System.Collections.Specialized.StringCollection
+		Dim myArray As System.Collections.Specialized.StringCollection
 		Dim CurrentComment As Integer
 		For Column = 1 To NumSegments
 			CostCalc = GetSegment(Column)
 			prt.FMT(CostCalc.CarrierID, 1, 10, False)
 			'   get the documentation lines and put them in the output
-			myArray = New System.Collections.Specialized.StringCollection
 			myArray = pETableData.GetRailroadComments(CostCalc.CarrierID)
 			For CurrentComment = 0 To myArray.Count - 1
 				prt.FMT(myArray(CurrentComment), 12)
@@ -600,7 +596,7 @@ Public Class frmResults
 		Dim FVarIdx As Integer
 		Dim Page As String
 		
-		Page = New String(CType("-", Char), TotalColmums)
+		Page = New String("-"c, TotalColumns)
 		
 		For Idx = 1 To clsTable.NumberofDetailValues
 			FVarIdx = clsTable(Idx)
@@ -643,7 +639,7 @@ Public Class frmResults
 		Dim Total(TotalSegmentsAllowed) As Double
 		Dim JurisdSum(TotalSegmentsAllowed) As Double
 		Dim VarLoss(TotalSegmentsAllowed) As Double
-		Dim LossDamge(TotalSegmentsAllowed) As Double
+		Dim LossDamage(TotalSegmentsAllowed) As Double
 		Dim Counter As Integer
 		Dim TotalRVCRatio, TotalUnAdjustedVariableCost, TotalAdjustedVariableCost, PerCWT, PerCWT_FULLY As Double
 		
@@ -674,12 +670,12 @@ Public Class frmResults
 			' = 1,250.
 			JurisdSum(LineCount) = Total(LineCount) * VarLoss(LineCount)
 			JurisdSum(0) = JurisdSum(0) + JurisdSum(LineCount)
-			LossDamge(LineCount) = FVars(274) * pUserChoice(LineCount)
-			LossDamge(0) = LossDamge(0) + LossDamge(LineCount)
+			LossDamage(LineCount) = FVars(274) * pUserChoice(LineCount)
+			LossDamage(0) = LossDamage(0) + LossDamage(LineCount)
 		Next LineCount
 		
-		TotalUnAdjustedVariableCost = Total(0) + LossDamge(0)
-		TotalAdjustedVariableCost = JurisdSum(0) + LossDamge(0)
+		TotalUnAdjustedVariableCost = Total(0) + LossDamage(0)
+		TotalAdjustedVariableCost = JurisdSum(0) + LossDamage(0)
 		' Segment is the last one from the loop, so its ShipmentWeight sets the hundredweight
 		' divisor. The loop must have run at least once.
 		PerCWT = TotalUnAdjustedVariableCost / (Segment.ShipmentWeight * pUserChoice.NumCars * 20)
@@ -693,7 +689,7 @@ Public Class frmResults
 		SumPrintDataTotal(Total, 696, "TOTAL VARIABLE COST LESS LOSS & DAMAGE")
 		SumPrintDataTotal(VarLoss, 697, "CONSTANT COST MARKUP RATIO")
 		SumPrintDataTotal(JurisdSum, 698, "FULLY ALLOCATED COST LESS LOSS & DAMAGE")
-		SumPrintDataTotal(LossDamge, 699, "LOSS AND DAMAGE CLAIMS")
+		SumPrintDataTotal(LossDamage, 699, "LOSS AND DAMAGE CLAIMS")
 
 		prt.FMT("700  TOTAL VARIABLE SHIPMENT COST", 1)
 		prt.FMT(TotalUnAdjustedVariableCost.ToString("N2"), TotalColumnStart, 8, True)
@@ -775,7 +771,7 @@ Public Class frmResults
 	End Sub
 	
 	Private Sub TotalNewPage()
-		Dim Page As String = New String(CType("-", Char), TotalColmums)
+		Dim Page As String = New String("-"c, TotalColumns)
 		Dim TableColumnStart As Integer
 		Dim LineCount As Integer
 		
@@ -856,7 +852,7 @@ Public Class frmResults
 	
 	
 	Private Sub DetailNewPageHeader()
-		Dim Page As String = New String(CType("-", Char), TotalColmums)
+		Dim Page As String = New String("-"c, TotalColumns)
 		Dim TblCol As Integer
 		Dim Count As Integer
 		
@@ -900,7 +896,7 @@ Public Class frmResults
 	End Sub
 	
 	Private Sub DetailHeader()
-		Dim Page As String = New String(CType("-", Char), TotalColmums)
+		Dim Page As String = New String("-"c, TotalColumns)
 		
 		prt.FMT(Page, 1)
 		prt.NewLine()
@@ -918,7 +914,7 @@ Public Class frmResults
 	End Sub
 	
 	Private Sub DetailFooter()
-		Dim Page As String = New String(CType("-", Char), TotalColmums)
+		Dim Page As String = New String("-"c, TotalColumns)
 		Dim stDate As String
 		
 		prt.NewLine()
@@ -1087,8 +1083,8 @@ Public Class frmResults
 	''' For example, with FtCar = 5, (#1) becomes "105" and (#4) becomes "205".
 	''' </summary>
 	Private Function wildcardScruber(ByVal orig As String) As String
-		Dim temp As String = New String("")
-		Dim answ As String = New String("")
+		Dim temp As String = ""
+		Dim answ As String = ""
 		Dim pos As Integer
 		Dim idx As Integer
 		
