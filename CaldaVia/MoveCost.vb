@@ -81,10 +81,10 @@ Public Class MoveCost
     Private OwnIdx As Integer
     Private ComIdx As Integer
     ''' <summary>
-    ''' Counts only runs that passed PrametersSet. Run 1 applies defaults and table adjustments;
+    ''' Counts only runs that passed ParametersSet. Run 1 applies defaults and table adjustments;
     ''' later runs keep the values the caller changed in between.
     ''' </summary>
-    Private NCALL As Object
+    Private NCALL As Integer
     Private RefTCU As Boolean
     Private sCarrierID As String
 
@@ -115,7 +115,7 @@ Public Class MoveCost
             If Not bDataLoaded And ETable IsNot Nothing Then
                 If ETable.RailroadAbbrevExists(value) Then
                     sCarrierID = value
-                    ' A read failure leaves bDataLoaded False, so PrametersSet fails and Calculate
+                    ' A read failure leaves bDataLoaded False, so ParametersSet fails and Calculate
                     ' returns zeros without raising.
                     Try
                         dEdata = ETable.GetETableData(value)
@@ -1160,7 +1160,7 @@ Public Class MoveCost
 
         ' An incomplete setup exits before NCALL is incremented, so the first-run defaults still
         ' apply to the first complete run.
-        If PrametersSet() = False Then Exit Sub
+        If ParametersSet() = False Then Exit Sub
         NCALL += 1
 
         If NCALL = 1 Then
@@ -1935,7 +1935,7 @@ Public Class MoveCost
             FVALS(304) = RESULT(95)
         End If
 
-        ' PrametersSet already limits ComIdx to 1 to 82, and this guard keeps the index inside the
+        ' ParametersSet already limits ComIdx to 1 to 82, and this guard keeps the index inside the
         ' table. Example: 900 tons × 0.5 = 450.
         If ComIdx <= 0 Or ComIdx > 82 Then
             X = 0
@@ -2360,11 +2360,8 @@ Public Class MoveCost
         UTmile = UTMCIR * Lerat
         TTMILE = UTmile + WYMILE + TRMILE
     End Sub
-    ''' <summary>
-    ''' The parameters are Object, so these products are late-bound.
-    ''' </summary>
-    Private Sub OMTERM(ByVal THAOMT As Object, ByVal UOMTTO As Object, ByVal UOMTTD As Object,
-                       ByVal UOMTTR As Object,
+    Private Sub OMTERM(ByVal THAOMT As Double, ByVal UOMTTO As Double, ByVal UOMTTD As Double,
+                       ByVal UOMTTR As Double,
                        ByRef VOMTTO As Double, ByRef VOMTTD As Double, ByRef VOMTTR As Double)
         VOMTTO = THAOMT * UOMTTO
         VOMTTD = THAOMT * UOMTTD
@@ -2719,7 +2716,7 @@ Public Class MoveCost
                 If ATYPE = 2 Then ENDSEM = ENDSEM * 0.5 'manifest service 1 unit & manifest divided by nunit customer switched
                 If ATYPE = 3 Then ENDSEM = ENDSEM * 0.25
                 ' Three quarters of the cost stays and one quarter is spread over the cars, e.g. 8
-                ' with 4 cars gives 6 + 0.5 = 6.5. PrametersSet guarantees ANUMC is at least 1.
+                ' with 4 cars gives 6 + 0.5 = 6.5. ParametersSet guarantees ANUMC is at least 1.
                 EOPCMC = EOPCMC * 0.75 + EOPCMC * 0.25 / ANUMC
                 EOPLTC = EOPLTC * 0.75 + EOPLTC * 0.25 / ANUMC
                 EOPCLC = EOPCLC * 0.75 + EOPCLC * 0.25 / ANUMC
@@ -2775,7 +2772,7 @@ Public Class MoveCost
     ''' Distance must be nonzero, and cars and tons at least 1. Values the setters accept below 1,
     ''' such as 0.5 tons, still fail here.
     ''' </summary>
-    Private Function PrametersSet() As Boolean
+    Private Function ParametersSet() As Boolean
         Dim bState As Boolean = True
         If bProblems Then bState = False
         If Not bDataLoaded Then bState = False
@@ -2792,10 +2789,10 @@ Public Class MoveCost
     ''' <summary>
     ''' Once the flag is set it is never cleared, so the object stays unusable.
     ''' </summary>
-    Private WriteOnly Property Problem() As Object
-        Set(ByVal value As Object)
+    Private WriteOnly Property Problem() As Boolean
+        Set(ByVal value As Boolean)
             If Not bProblems Then
-                bProblems = CBool(value)
+                bProblems = value
             End If
         End Set
     End Property
