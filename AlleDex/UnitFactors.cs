@@ -395,7 +395,7 @@ namespace AlleDex
 		}
 		private void TableE1Part1(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber,Col;
 			int[] start = new int[4];
 			start[0] = 0;
@@ -405,7 +405,7 @@ namespace AlleDex
 
 			for(LineNumber=1;LineNumber<23;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E1P1", LineNumber + 100));
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E1P1", LineNumber + 100));
 				for(Col=1;Col<4;Col++)
 				{
 					// Skipped cells still move their column index forward, so the array keeps its
@@ -421,7 +421,7 @@ namespace AlleDex
 						else if(LineNumber == 17 && Col >= 2){}
 						else if(LineNumber == 21 && Col >= 2){}
 						else if(LineNumber == 22 && Col >= 2){}
-										else AddXmlAttribute(MyTableE1Sect1,
+										else AddXmlAttribute(LineElement,
 						WorktableAbbrevation(Col),E[start[Col]].ToString());
 					}
 					start[Col]++;
@@ -430,7 +430,7 @@ namespace AlleDex
 		}
 		private void TableE1Part2(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber,Col;
 			int[] start = new int[14];
 			// Each column starts 21 slots after the previous one, which matches the 21 lines
@@ -442,34 +442,34 @@ namespace AlleDex
 
 			for(LineNumber=1;LineNumber<22;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E1P2", LineNumber + 200));
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E1P2", LineNumber + 200));
 				for(Col=1;Col<14;Col++)
 				{
 					if(LineNumber == 15 && Col <= 12){}
 					else if(LineNumber == 16 && Col <= 12){}
 					else if(LineNumber == 19 && Col == 13){}
 					else
-					AddXmlAttribute(MyTableE1Sect1,WorktableAbbrevation(Col),E[start[Col]].ToString());
+					AddXmlAttribute(LineElement,WorktableAbbrevation(Col),E[start[Col]].ToString());
 					start[Col]++;
 				}
 			}
 		}
 		private void TableE1Part3(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber;
 			int Col = 1;
 			int Ndx = 340;
 			for(LineNumber=1;LineNumber<83;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E1P3", LineNumber + 300));
-				AddXmlAttribute(MyTableE1Sect1,WorktableAbbrevation(Col),E[Ndx].ToString());
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E1P3", LineNumber + 300));
+				AddXmlAttribute(LineElement,WorktableAbbrevation(Col),E[Ndx].ToString());
 				Ndx++;
 			}
 		}
 		private void TableE2Part1(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber,Col;
 			int[] start = new int[30];
 			// Each column starts 18 slots after the previous one, which matches the 18 lines
@@ -482,42 +482,40 @@ namespace AlleDex
 
 			for(LineNumber=1;LineNumber<19;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E2P1", LineNumber + 100));
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E2P1", LineNumber + 100));
 				for(Col=1;Col<30;Col++)
 				{
-					AddXmlAttribute(MyTableE1Sect1,WorktableAbbrevation(Col),E[start[Col]].ToString());
+					AddXmlAttribute(LineElement,WorktableAbbrevation(Col),E[start[Col]].ToString());
 					start[Col]++;
 				}
 			}
 		}
 		private void TableE2Part2(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber;
 			int Col = 1;
 			int Ndx = 944;
 			for(LineNumber=1;LineNumber<21;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E2P2", LineNumber + 200));
-				AddXmlAttribute(MyTableE1Sect1,WorktableAbbrevation(Col),E[Ndx].ToString());
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E2P2", LineNumber + 200));
+				AddXmlAttribute(LineElement,WorktableAbbrevation(Col),E[Ndx].ToString());
 				Ndx++;
 			}
 		}
 		private void TableE2Part3(double[] E)
 		{
-			XmlElement MyTableE1Sect1;
+			XmlElement LineElement;
 			int LineNumber,Col;
-			int[] start;
 			// Two columns of five lines each, at slots 964 to 968 and 969 to 973.
-			int[] start2 = {0,964,969};
-			start = start2;
+			int[] start = {0,964,969};
 
 			for(LineNumber=1;LineNumber<6;LineNumber++)
 			{
-				MyTableE1Sect1 = AddXmlElement(ETableElements, WorktableAddress("E2P3", LineNumber + 300));
+				LineElement = AddXmlElement(ETableElements, WorktableAddress("E2P3", LineNumber + 300));
 				for(Col=1;Col<3;Col++)
 				{
-					AddXmlAttribute(MyTableE1Sect1,WorktableAbbrevation(Col),E[start[Col]].ToString());
+					AddXmlAttribute(LineElement,WorktableAbbrevation(Col),E[start[Col]].ToString());
 					start[Col]++;
 				}
 			}

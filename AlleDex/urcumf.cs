@@ -23,7 +23,7 @@ namespace AlleDex
 			}
 			// All four checks run before any throw, so the message names the first missing part in
 			// the order railroad, years, indices, dictionary.
-			bool FileExists = FileRailroads();
+			bool RailroadData = FileRailroads();
 			bool YearData = false,Indicies = false,Dictionary = false;
 			XmlNodeList mynodelist;
 			mynodelist = xmlRailroadFile.GetElementsByTagName("DataYears");
@@ -34,14 +34,14 @@ namespace AlleDex
 			if(mynodelist.Count > 0) Dictionary = true;
 			// The dictionary must be loaded first, because Load_RailroadData returns false for any
 			// account that has no dictionary entry.
-			if(FileExists && YearData && Indicies && Dictionary)
+			if(RailroadData && YearData && Indicies && Dictionary)
 			{
 				Define_Worktable_Accounts();
 				FileIDString();
 			}
 			else
 			{
-				if( !FileExists ) throw new System.Exception("Input File Does not Contain Valid Railroad Data");
+				if( !RailroadData ) throw new System.Exception("Input File Does not Contain Valid Railroad Data");
 				if( !YearData ) throw new System.Exception("Input File Does not Contain Valid Processing Years");
 				if( !Indicies ) throw new System.Exception("Input File Does not Contain Valid Railroad Indicies");
 				if( !Dictionary ) throw new System.Exception("Input File Does not Contain Valid Account Dictionary Records");
@@ -63,7 +63,6 @@ namespace AlleDex
 		/// filled.
 		/// </summary>
 		double [,] URCSIndicies = new double [31,5];
-		private static double [] fordat = new double [11];
 		public int[] FileYears()
 		{
 			XmlNodeList mynodelist;
@@ -163,7 +162,6 @@ namespace AlleDex
 			}
 			UMFData ptr_URCS;
 			int RRnode;
-			int URCSNode;
 			int RailroadSetSize,UserSetSize;
 			string UMFAccount;
 			int i,j,k;
