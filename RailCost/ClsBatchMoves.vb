@@ -1091,93 +1091,89 @@ EndIt:
     Private Sub SetDetailedPrameter(ByVal sCommand As String, ByVal CostParm As String)
         Dim Command As Integer
         Dim Value As Double
-        Try
-            Command = CInt(sCommand)
-            If Command > 0 And Command < 65 Then
-                Value = CDbl(CostParm)
-                If Command = 1 Then CostProcess.Circuity = Value
-                If Command = 2 Then CostProcess.TareWeight = Value
-                If Command = 3 Then CostProcess.LERatio = Value
-                If Command = 4 Then CostProcess.SPRatio = Value
-                If Command = 5 Then CostProcess.ThroughLoco = Value
-                If Command = 6 Then CostProcess.WayLoco = Value
-                If Command = 7 Then CostProcess.UnitLoco = Value
-                If Command = 8 Then CostProcess.WeightThrough = Value
-                If Command = 9 Then CostProcess.WeightWay = Value
-                If Command = 10 Then CostProcess.WeightUnit = Value
-                If Command = 11 Then CostProcess.ThroughCWages = Value
-                If Command = 12 Then CostProcess.WayCWages = Value
-                If Command = 13 Then CostProcess.UnitCWages = Value
-                If Command = 14 Then CostProcess.ThroughMiles = Value
-                If Command = 15 Then CostProcess.WayMiles = Value
-                If Command = 16 Then CostProcess.UnitMiles = Value
-                If Command = 17 Then CostProcess.IndustrySwitches = Value
-                If Command = 18 Then CostProcess.InterChangeSwitches = Value
-                If Command = 19 Then CostProcess.MilesIISW = Value
-                If Command = 20 Then CostProcess.MilesInterSW = Value
+        Command = CInt(sCommand)
+        If Command > 0 And Command < 65 Then
+            Value = CDbl(CostParm)
+            If Command = 1 Then CostProcess.Circuity = Value
+            If Command = 2 Then CostProcess.TareWeight = Value
+            If Command = 3 Then CostProcess.LERatio = Value
+            If Command = 4 Then CostProcess.SPRatio = Value
+            If Command = 5 Then CostProcess.ThroughLoco = Value
+            If Command = 6 Then CostProcess.WayLoco = Value
+            If Command = 7 Then CostProcess.UnitLoco = Value
+            If Command = 8 Then CostProcess.WeightThrough = Value
+            If Command = 9 Then CostProcess.WeightWay = Value
+            If Command = 10 Then CostProcess.WeightUnit = Value
+            If Command = 11 Then CostProcess.ThroughCWages = Value
+            If Command = 12 Then CostProcess.WayCWages = Value
+            If Command = 13 Then CostProcess.UnitCWages = Value
+            If Command = 14 Then CostProcess.ThroughMiles = Value
+            If Command = 15 Then CostProcess.WayMiles = Value
+            If Command = 16 Then CostProcess.UnitMiles = Value
+            If Command = 17 Then CostProcess.IndustrySwitches = Value
+            If Command = 18 Then CostProcess.InterChangeSwitches = Value
+            If Command = 19 Then CostProcess.MilesIISW = Value
+            If Command = 20 Then CostProcess.MilesInterSW = Value
 
-                If Command = 21 Then CostProcess.CDIndSW = Value
-                If Command = 22 Then CostProcess.CDIntSW = Value
-                If Command = 23 Then CostProcess.CDIISW = Value
-                If Command = 24 Then CostProcess.CDIASW = Value
-                If Command = 25 Then CostProcess.CDIESW = Value
-                If Command = 26 Then CostProcess.CDLUIndSW = Value
-                If Command = 27 Then CostProcess.CDLUIASW = Value
-                If Command = 28 Then CostProcess.CDLUIESW = Value
-                If Command = 29 Then CostProcess.CMIndSW = Value
-                If Command = 30 Then CostProcess.CMIntSW = Value
-                If Command = 31 Then CostProcess.CMIISW = Value
-                If Command = 32 Then CostProcess.CMIASW = Value
-                If Command = 33 Then CostProcess.CMIESW = Value
-                If Command = 35 Then CostProcess.FCInt = Value
-                If Command = 36 Then CostProcess.FCIISW = Value
-                If Command = 37 Then CostProcess.FCIASW = Value
-                If Command = 38 Then CostProcess.FCIESW = Value
-                If Command = 39 Then CostProcess.SWEngMinInd = Value
-                If Command = 40 Then CostProcess.SWEngMinInt = Value
-                If Command = 41 Then CostProcess.SWEngMinII = Value
-                If Command = 42 Then CostProcess.SWEngMinIA = Value
-                If Command = 43 Then CostProcess.SWEngMinIE = Value
-                If Command = 44 Then CostProcess.CDRun = Value
-                If Command = 45 Then CostProcess.CDYard = Value
-                If Command = 46 Then CostProcess.CMCD = Value
-                If Command = 47 Then CostProcess.RRCMCharge = Value
-                If Command = 48 Then CostProcess.RRCDCharge = Value
-                If Command = 49 Then CostProcess.CMRent = Value
-                If Command = 50 Then CostProcess.GenOverhead = Value
-                If Command = 51 Then
-                    ' For codes 51 and 63, only exactly 1 sets the flag True; any other number
-                    ' sets it False.
-                    If Value = 1.0# Then
-                        CostProcess.Accessorial = True
-                    Else
-                        CostProcess.Accessorial = False
-                    End If
+            If Command = 21 Then CostProcess.CDIndSW = Value
+            If Command = 22 Then CostProcess.CDIntSW = Value
+            If Command = 23 Then CostProcess.CDIISW = Value
+            If Command = 24 Then CostProcess.CDIASW = Value
+            If Command = 25 Then CostProcess.CDIESW = Value
+            If Command = 26 Then CostProcess.CDLUIndSW = Value
+            If Command = 27 Then CostProcess.CDLUIASW = Value
+            If Command = 28 Then CostProcess.CDLUIESW = Value
+            If Command = 29 Then CostProcess.CMIndSW = Value
+            If Command = 30 Then CostProcess.CMIntSW = Value
+            If Command = 31 Then CostProcess.CMIISW = Value
+            If Command = 32 Then CostProcess.CMIASW = Value
+            If Command = 33 Then CostProcess.CMIESW = Value
+            If Command = 35 Then CostProcess.FCInt = Value
+            If Command = 36 Then CostProcess.FCIISW = Value
+            If Command = 37 Then CostProcess.FCIASW = Value
+            If Command = 38 Then CostProcess.FCIESW = Value
+            If Command = 39 Then CostProcess.SWEngMinInd = Value
+            If Command = 40 Then CostProcess.SWEngMinInt = Value
+            If Command = 41 Then CostProcess.SWEngMinII = Value
+            If Command = 42 Then CostProcess.SWEngMinIA = Value
+            If Command = 43 Then CostProcess.SWEngMinIE = Value
+            If Command = 44 Then CostProcess.CDRun = Value
+            If Command = 45 Then CostProcess.CDYard = Value
+            If Command = 46 Then CostProcess.CMCD = Value
+            If Command = 47 Then CostProcess.RRCMCharge = Value
+            If Command = 48 Then CostProcess.RRCDCharge = Value
+            If Command = 49 Then CostProcess.CMRent = Value
+            If Command = 50 Then CostProcess.GenOverhead = Value
+            If Command = 51 Then
+                ' For codes 51 and 63, only exactly 1 sets the flag True; any other number
+                ' sets it False.
+                If Value = 1.0# Then
+                    CostProcess.Accessorial = True
+                Else
+                    CostProcess.Accessorial = False
                 End If
-                If Command = 52 Then CostProcess.TonsLake = Value
-                If Command = 53 Then CostProcess.TonsCoal = Value
-                If Command = 54 Then CostProcess.TonsOre = Value
-                If Command = 55 Then CostProcess.TonsMarine = Value
-                If Command = 56 Then CostProcess.TFCTrailers = Value
-                If Command = 57 Then CostProcess.TFCperFlat = Value
-                If Command = 58 Then CostProcess.TFCPlanCode = Value
-                If Command = 59 Then CostProcess.TFCLineMi = Value
-                If Command = 60 Then CostProcess.TFCTrailerDays = Value
-                If Command = 61 Then CostProcess.TFCTareWT = Value
-                If Command = 62 Then CostProcess.TFCLERatio = Value
-                If Command = 63 Then
-                    If Value = 1.0# Then
-                        CostProcess.TFCIsRef = True
-                    Else : CostProcess.TFCIsRef = False
-                    End If
-                End If
-                If Command = 64 Then CostProcess.AutosShip = Value
-
-
             End If
-        Catch ex As Exception
-            Throw
-        End Try
+            If Command = 52 Then CostProcess.TonsLake = Value
+            If Command = 53 Then CostProcess.TonsCoal = Value
+            If Command = 54 Then CostProcess.TonsOre = Value
+            If Command = 55 Then CostProcess.TonsMarine = Value
+            If Command = 56 Then CostProcess.TFCTrailers = Value
+            If Command = 57 Then CostProcess.TFCperFlat = Value
+            If Command = 58 Then CostProcess.TFCPlanCode = Value
+            If Command = 59 Then CostProcess.TFCLineMi = Value
+            If Command = 60 Then CostProcess.TFCTrailerDays = Value
+            If Command = 61 Then CostProcess.TFCTareWT = Value
+            If Command = 62 Then CostProcess.TFCLERatio = Value
+            If Command = 63 Then
+                If Value = 1.0# Then
+                    CostProcess.TFCIsRef = True
+                Else : CostProcess.TFCIsRef = False
+                End If
+            End If
+            If Command = 64 Then CostProcess.AutosShip = Value
+
+
+        End If
 
     End Sub
 
