@@ -605,11 +605,8 @@ Public Class clsCSVOutput
         For Segment = 1 To NumSegments
             moveDefinition = GetSegment(Segment - 1)
             Dim hold As Double() = GetCost(Segment)
-            tmpD1(Segment) = hold(0)
             ' hold(319) is already 0 when JurisdictionalCharges is off.
-            If pUserChoice.JurisdictionalCharges = True Then
-                tmpD1(Segment) = hold(0) + hold(319)
-            End If
+            tmpD1(Segment) = hold(0) + hold(319)
             If Segment = 1 Then
                 Try
                     shipmentWeight = moveDefinition.ShipmentWeight

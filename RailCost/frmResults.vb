@@ -659,11 +659,8 @@ Public Class frmResults
 		For LineCount = 1 To NumSegments
 			Segment = GetSegment(LineCount)
 			FVars = GetCost(LineCount)
-			Total(LineCount) = FVars(0)
 			' As on the summary page, FVars(319) is already 0 when JurisdictionalCharges is off.
-			If pUserChoice.JurisdictionalCharges = True Then
-				Total(LineCount) = FVars(0) + FVars(319)
-			End If
+			Total(LineCount) = FVars(0) + FVars(319)
 			Total(0) = Total(0) + Total(LineCount)
 			VarLoss(LineCount) = FVars(320)
 			' Fully allocated cost = total × markup ratio at index 320. For example, 1,000 × 1.25
